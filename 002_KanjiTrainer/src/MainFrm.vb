@@ -98,6 +98,21 @@ Partial Public Class MainFrm
 
         End Sub
 
+        ''' <summary>
+        ''' Reads RecentDicts1 .. RecentDicts5 as written by SaveRecentDicts ("label|paths") and
+        ''' offers each label under the parent form's Recent dicts menu. Reading registers the keys,
+        ''' which lets SetValue store them again on close.
+        ''' </summary>
+        Public Sub LoadRecentDicts(ByVal thisConfig As Config_Class)
+            For aCount As Integer = 1 To 5
+                Dim aParts() As String = thisConfig.GetValue("RecentDicts" & aCount, "").Split(New Char() {"|"}, 2)
+                If aParts.Length = 2 AndAlso Not myRecentDictContainers.ContainsKey(aParts(0)) Then
+                    myRecentDictContainers.Add(aParts(0), aParts(1))
+                    myParentFrm.MenuItem15.MenuItems.Add(aParts(0), AddressOf myParentFrm.OnRecentDictsClick)
+                End If
+            Next
+        End Sub
+
         Public Sub SaveRecentDicts(ByVal thisConfig As Config_Class)
             Dim aCount As Integer = 1
             ' Entries are written as RecentDicts1, RecentDicts2, ... in sorted label order, each

@@ -36,8 +36,8 @@ Public Class TrayModeFrm
         ' not a number, so only the 10 ms waits would remain.
         myIntervalSec = Val(myConfig.GetValue("TrayModeIntSec", "10"))
         Try
-            myPauseIcon = New Bitmap(Application.StartupPath & "\pause.ico")
-            myPlayIcon = New Bitmap(Application.StartupPath & "\play.ico")
+            myPauseIcon = New Bitmap(IO.Path.Combine(Application.StartupPath, "pause.ico"))
+            myPlayIcon = New Bitmap(IO.Path.Combine(Application.StartupPath, "play.ico"))
         Catch ex As Exception
             MsgBox("Error loading icon files !", MsgBoxStyle.Critical, "Error")
         End Try
@@ -68,7 +68,7 @@ Public Class TrayModeFrm
                 End If
                 If myIsPlaying And myStepState = ShowState.SHOW_TRANSLATION Then
                     Label2.Text = spaceString(myActKanji.Reading)
-                    Label3.Text = myActKanji.Item(myMainFrm.ActTransLangCode)
+                    Label3.Text = myActKanji.Translation(myMainFrm.ActTransLangCode)
                     Me.Refresh()
                     myStepState = ShowState.SHOW_KANJI
                 End If

@@ -222,7 +222,7 @@ Public Class TypeGameFrm
         Me.myActKanji = CType(Me.myToLearnKanjiList(rand.Next(0, Me.myToLearnKanjiList.Count)), GameKanji)
 
         Label2.Text = myActKanji.Kanji.Reading
-        Label3.Text = myActKanji.Kanji.Item(MainClass.myMainFrm.ActTransLangCode)
+        Label3.Text = myActKanji.Kanji.Translation(MainClass.myMainFrm.ActTransLangCode)
         Label4.Text = ""
         Label5.Text = myToLearnKanjiList.Count & " Kanjis left."
     End Sub
