@@ -191,7 +191,8 @@ Partial Public Class MainFrm
         Label2.Text = ""
         TextBox1.Enabled = True
         TextBox1.Focus()
-        Button4.Visible = False
+        ' Writing mode keeps its "書いた" button for every word; reading mode shows it at STAGE_3.
+        Button4.Visible = (myLearnMode = LearnMode.WRITING)
         Button4.Enabled = (Not myActKanji Is Nothing)
 
         myActState = LearnState.INIT
