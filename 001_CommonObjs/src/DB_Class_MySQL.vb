@@ -123,6 +123,7 @@ Public Class DB_Class_MySQL
         MyConnection = MyConnections.Item(MyCursor)
         MyActiveConnection = MyConnection
         MyCurrentCursor = MyCursor
+        Return True
     End Function
 
     Public Overrides Function CursorExists(ByVal MyCursor As Integer) As Boolean
@@ -481,7 +482,7 @@ Public Class DB_Class_MySQL
         MyCharset = GetCharset(MyCollation)
         ' MySQL needs at least one column in create table, so a placeholder DummyField int column
         ' is created first.
-        CreateTable = Execute_SQL("create table " & MyTableName & "(DummyField int) " & IIf(MyCharset.Length > 0, "DEFAULT CHARACTER SET " & MyCharset, "") & " " & IIf(MyCollation.Length > 0, "COLLATE " & MyCollation, "") & " " & IIf(MyEngine.Length > 0, "TYPE = " & MyEngine, "") & " " & IIf(MyRowFormat.Length > 0, "ROW_FORMAT = " & MyRowFormat, ""))
+        CreateTable = Execute_SQL("create table " & MyTableName & "(DummyField int) " & IIf(MyCharset.Length > 0, "DEFAULT CHARACTER SET " & MyCharset, "") & " " & IIf(MyCollation.Length > 0, "COLLATE " & MyCollation, "") & " " & IIf(MyEngine.Length > 0, "ENGINE = " & MyEngine, "") & " " & IIf(MyRowFormat.Length > 0, "ROW_FORMAT = " & MyRowFormat, ""))
     End Function
 
     'table related functions
