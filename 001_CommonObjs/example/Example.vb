@@ -9,11 +9,7 @@ Module Example
     Sub Main(ByVal thisArgs() As String)
         Dim aConfig As New Config_Class(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "example.xml"))
         Dim aStartFolder As String = aConfig.GetValue("StartFolder", IO.Directory.GetCurrentDirectory)
-        If thisArgs.Length > 0 Then
-            aStartFolder = thisArgs(0)
-            aConfig.SetValue("StartFolder", aStartFolder)
-        End If
-        aConfig.SaveConfigFile()
+        If thisArgs.Length > 0 Then aStartFolder = thisArgs(0)
 
         Dim aWalker As New FS_Folders_Class
         Dim aFolder As FS_Folders_Class.SubFolder_Type
@@ -21,6 +17,8 @@ Module Example
             Console.WriteLine("Folder not found: " & aStartFolder)
             Return
         End If
+        aConfig.SetValue("StartFolder", aStartFolder)
+        aConfig.SaveConfigFile()
         While aWalker.Get_Next_Folder(aFolder)
             Console.WriteLine(New String(" "c, aFolder.FolderDepth * 2) & aFolder.Foldername)
         End While

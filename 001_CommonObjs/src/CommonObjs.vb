@@ -162,6 +162,7 @@ Public Class Reg_Class
         ' after one full pass with no change. It returns True if any value changed.
         While True
             For Each MyCachedRegValue In MyCachedRegValues.Values
+                IsEqual = False
                 fWertLesen(MyCachedRegValue.MyPath, MyCachedRegValue.MyKey, False, IsEqual)
                 If IsEqual Then
                     UpdateRegKeys = True

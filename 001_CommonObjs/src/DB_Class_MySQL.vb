@@ -150,6 +150,7 @@ Public Class DB_Class_MySQL
     Public Overrides Function StartTransaction() As Boolean
         MyTransaction = Nothing
         MyTransaction = MyActiveConnection.BeginTransaction
+        Return True
     End Function
 
     Public Overrides Function EndTransaction(DoCommit As Boolean) As Boolean
@@ -159,6 +160,7 @@ Public Class DB_Class_MySQL
             MyTransaction.Rollback()
         End If
         MyTransaction = Nothing
+        Return True
     End Function
 
     'execute SQL
@@ -293,6 +295,7 @@ Public Class DB_Class_MySQL
         ' string of cursors created later.
         If Execute_SQL("use " & MyDBName) Then
             MyDB_DBName = MyDBName
+            Return True
         End If
     End Function
 

@@ -20,7 +20,7 @@ Public Class Settings_Class
             MyQueryTable = .Select_Data("*", MySettingsTable.TableName, "", False, False)
             Do While MyQueryTable.FetchNext
                 MySettingsItem.MyKey = MyQueryTable.GetValue(MySettingsTable.Get_Index("MyKey"), TypeCode.String)
-                MySettingsItem.MyValue = MyQueryTable.GetValue(MySettingsTable.Get_Index("MyValue"), TypeCode.String)
+                MySettingsItem.MyValue = .Replace_Special_Chars(MyQueryTable.GetValue(MySettingsTable.Get_Index("MyValue"), TypeCode.String), DB_Class.Replace_Special_Chars_Direction.Replace_Hash2Unicode)
                 MySettings.Add(MySettingsItem.MyKey, MySettingsItem)
             Loop
             MyQueryTable.Close()

@@ -148,16 +148,21 @@ Public Class DatabaseTests
         Assert.Equal(0, aDB.CurrentCursor)
         Assert.False(aDB.CursorExists(1))
 
-        aDB.StartTransaction()
+        Assert.True(aDB.StartTransaction())
         Assert.True(aDB.Execute_SQL("insert into " & aTable & " (name) values (""gone"")"))
         Assert.Equal(1, aDB.GetCount(aTable, ""))
-        aDB.EndTransaction(False)
+        Assert.True(aDB.EndTransaction(False))
         Assert.Equal(0, aDB.GetCount(aTable, ""))
 
         Dim aOK As Boolean = True
         Assert.Single(AnswerBoxes(Sub() aOK = aDB.Execute_SQL("selectt 1")))
         Assert.False(aOK)
         Assert.Contains("SQL syntax", CStr(aDB.Last_SQL_Error))
+        Assert.True(aDB.SelectActiveDatabase(myDBName))
+        aOK = True
+        Assert.Single(AnswerBoxes(Sub() aOK = aDB.SelectActiveDatabase(myDBName & "_none")))
+        Assert.False(aOK)
+        Assert.Equal(myDBName, aDB.DB_DBName)
         aDB.Disconnect_DB()
     End Sub
 
@@ -177,6 +182,13 @@ Public Class DatabaseTests
         Assert.Equal("blue", New Settings_Class(aTable, aDB).GetSingleSetting("Color"))
         Assert.Equal("", aSettings.GetSingleSetting("Unknown", False, "", False))
         Assert.Equal(1, aDB.GetCount(aTable, ""))
+
+        ' Non-ASCII text is stored as &#NNN; and read back as it was given.
+        aSettings.SetSingleSetting("Greeting", "Grüß Gott", True)
+        Dim aReloaded As New Settings_Class(aTable, aDB)
+        Assert.Equal("Grüß Gott", aReloaded.GetSingleSetting("Greeting"))
+        aReloaded.SetSingleSetting("Greeting", "Tschüß", True)
+        Assert.Equal("Tschüß", New Settings_Class(aTable, aDB).GetSingleSetting("Greeting"))
         aDB.Disconnect_DB()
     End Sub
 

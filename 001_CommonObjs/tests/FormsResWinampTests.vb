@@ -55,9 +55,7 @@ Public Class FormsResWinampTests
         Assert.Equal(aTrack & vbNewLine, File.ReadAllText(aList))
         Assert.True(WaitFor(Function() aLines().Contains("/ADD " & aList)))
         aWinamp.Do_TrackList(New ArrayList({aTrack}), Winamp_Class.WinampTrackListMode.DoPlay)
-        ' Mono's Shell drops the first character of a quoted first argument, so only the list's
-        ' name is checked for the play command.
-        Assert.True(WaitFor(Function() aLines().Any(Function(l) l.EndsWith("temp_playlist.m3u") AndAlso Not l.StartsWith("/ADD"))))
+        Assert.True(WaitFor(Function() aLines().Contains(aList)))
 
         ' A missing track is reported, left out and makes the result 0.
         Assert.Equal({"Error"}, AnswerBoxes(Sub() Assert.Equal(0, aWinamp.Do_TrackList(New ArrayList({aTrack & ".gone", aTrack}), Winamp_Class.WinampTrackListMode.DoEnqueue))))

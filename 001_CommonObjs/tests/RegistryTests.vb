@@ -34,7 +34,20 @@ Public Class RegistryTests
         Assert.True(aReg.UpdateRegKeys())
         Assert.Equal("b", aReg.GetMySetting("", "Mode"))
         Assert.False(aReg.UpdateRegKeys())
-        Registry.LocalMachine.DeleteSubKey(aProgramKey)
+
+        ' Values cached from two subkeys; one subkey is deleted and the other's value changed.
+        Dim aSubkeys As New Reg_Class(aProgramKey)
+        aSubkeys.EnableCache = True
+        aSubkeys.SaveMySetting("One", "Width", "1")
+        aSubkeys.SaveMySetting("Two", "Height", "2")
+        Registry.LocalMachine.DeleteSubKey(aProgramKey & "\One")
+        Registry.LocalMachine.OpenSubKey(aProgramKey & "\Two", True).SetValue("Height", "3")
+        For Each aChanged As Boolean In {True, False}
+            Dim aUpdate As Task(Of Boolean) = Task.Run(Function() aSubkeys.UpdateRegKeys())
+            Assert.True(aUpdate.Wait(10000), "UpdateRegKeys does not return")
+            Assert.Equal(aChanged, aUpdate.Result)
+        Next
+        Registry.LocalMachine.DeleteSubKeyTree(aProgramKey)
     End Sub
 
     ' C3: the program's start builds MyReg, and keys listed in MyRegKeys are read and written.

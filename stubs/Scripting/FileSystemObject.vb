@@ -1,6 +1,6 @@
 ' Stand-in for the Windows COM object Scripting.FileSystemObject, which this machine lacks.
-' CreateObject("Scripting.FileSystemObject") finds it by its ProgId once this assembly is in the
-' process. It holds only the members that CommonObjs.FS_Folders_Class calls, over System.IO.
+' CreateObject("Scripting.FileSystemObject") finds it by its ProgId in Scripting.dll beside the
+' program. It holds only the members that CommonObjs.FS_Folders_Class calls, over System.IO.
 Imports System.IO
 Imports System.Runtime.InteropServices
 
@@ -16,7 +16,7 @@ Public Class FileSystemObject
     End Function
 
     ''' <summary>
-    ''' "C:" for "C:\dir"; on a file system without drive letters, the root ("/").
+    ''' "C:" for "C:\dir"; on a file system without drive letters, "".
     ''' </summary>
     Public Function GetDriveName(ByVal thisPath As String) As String
         Return Path.GetPathRoot(thisPath).TrimEnd(Path.DirectorySeparatorChar)
