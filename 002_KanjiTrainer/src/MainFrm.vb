@@ -106,7 +106,7 @@ Partial Public Class MainFrm
         Public Sub LoadRecentDicts(ByVal thisConfig As Config_Class)
             For aCount As Integer = 1 To 5
                 Dim aParts() As String = thisConfig.GetValue("RecentDicts" & aCount, "").Split(New Char() {"|"}, 2)
-                If aParts.Length = 2 AndAlso Not myRecentDictContainers.ContainsKey(aParts(0)) Then
+                If aParts.Length = 2 Then
                     myRecentDictContainers.Add(aParts(0), aParts(1))
                     myParentFrm.MenuItem15.MenuItems.Add(aParts(0), AddressOf myParentFrm.OnRecentDictsClick)
                 End If

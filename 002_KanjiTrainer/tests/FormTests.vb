@@ -190,6 +190,11 @@ Public Class FormTests
         Dim aMenu As Menu.MenuItemCollection = aMain.myIcon.ContextMenu.MenuItems
         AnswerBoxes(Sub() aMenu(1).PerformClick(), "3")
         Assert.Equal("3", MainClass.myConfig.GetValue("TrayModeIntSec", "10"))
+        ' Zero and text that is not a number are ignored.
+        For Each aIgnored As String In {"0", "x"}
+            AnswerBoxes(Sub() aMenu(1).PerformClick(), aIgnored)
+            Assert.Equal("3", MainClass.myConfig.GetValue("TrayModeIntSec", "10"))
+        Next
         aMenu(0).PerformClick()
         Assert.True(aMain.Visible)
         Assert.False(aMain.myIcon.Visible)

@@ -47,6 +47,47 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
+    ' K3: a label longer than 30 characters ends in "..." and keeps every path; a sixth set drops
+    ' the alphabetically first label, and the next start offers five.
+    <Fact>
+    Public Sub RecentSetsKeepFiveLabels()
+        Dim aDir As String = NewTempDir()
+        Dim aFrm As MainFrm = StartMainFrm(aDir)
+        Dim aNamed = Function(thisName As String) WriteFile(aDir, thisName & ".xml", NatureDict.Replace("""Nature""", """" & thisName & """"))
+        Dim aLong() As String = {"Longname01", "Longname02", "Longname03", "Longname04"}
+        For Each aSet As String In {String.Join(",", aLong), "Alpha", "Beta", "Delta", "Gamma", "Omega"}
+            aFrm.MenuItem7.PerformClick()
+            aFrm.LoadDictFiles(aSet.Split(","c).Select(aNamed).ToArray)
+            CallPrivate(aFrm, "SaveSettings")
+        Next
+        aFrm.Dispose()
+
+        aFrm = StartMainFrm(aDir)
+        Dim aLabels() As String = aFrm.MenuItem15.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray
+        Assert.Equal({"Beta", "Delta", "Gamma", "Omega"}, aLabels.Where(Function(l) Not l.StartsWith("Long")).ToArray)
+        Dim aLongLabel As MenuItem = aFrm.MenuItem15.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text.StartsWith("Long"))
+        Assert.EndsWith("...", aLongLabel.Text)
+        Assert.Subset(New HashSet(Of String)(aLong), New HashSet(Of String)(aLongLabel.Text.TrimEnd("."c).Split(","c)))
+        Assert.Equal(3, aLongLabel.Text.Split(","c).Length)
+        aLongLabel.PerformClick()
+        Assert.Equal(aLong, Dicts(aFrm).LoadedDictRes.Keys.Cast(Of String).OrderBy(Function(n) n).ToArray)
+        aFrm.Dispose()
+    End Sub
+
+    ' K2: a file that is not XML is skipped, and a dictionary whose name is loaded already is left
+    ' out, while the other files of the call load.
+    <Fact>
+    Public Sub LoadingSkipsBadFilesAndLoadedNames()
+        Dim aDir As String = NewTempDir()
+        Dim aFrm As MainFrm = StartMainFrm(aDir)
+        Dim aFirst As String = WriteFile(aDir, "a.xml", NatureDict)
+        aFrm.LoadDictFiles({aFirst, WriteFile(aDir, "bad.xml", "not xml"), WriteFile(aDir, "a2.xml", NatureDict.Replace("火山", "噴火")), WriteFile(aDir, "b.xml", VerbsDict)})
+        Assert.Equal({"Nature", "Verbs"}, Dicts(aFrm).LoadedDictRes.Keys.Cast(Of String).OrderBy(Function(n) n).ToArray)
+        Assert.Equal(aFirst, CType(Dicts(aFrm).LoadedDictRes("Nature"), DictResource).LoadedFilePath)
+        Assert.Equal(4, Dicts(aFrm).TotalKanjiCount)
+        aFrm.Dispose()
+    End Sub
+
     ' K4
     <Fact>
     Public Sub UnloadAllEmptiesTheSet()
@@ -105,6 +146,35 @@ Public Class MainFrmTests
         aFrm.Button3.PerformClick()
         Assert.NotNull(ActKanji(aFrm))
         Assert.EndsWith("1 Kanjis left, total 2", aFrm.StatusBar1.Text)
+        aFrm.Dispose()
+    End Sub
+
+    ' K6: however many answers are given, the rating and the file's knownval stay within -3..3.
+    <Fact>
+    Public Sub RatingsStayWithinRange()
+        Dim aDir As String = NewTempDir()
+        Dim aFile As String = WriteFile(aDir, "a.xml", NatureDict)
+        Dim aFrm As MainFrm = StartMainFrm(aDir)
+        aFrm.LoadDictFiles({aFile})
+        Dim aMountain As Kanji = Dicts(aFrm).MergedKanjis.Cast(Of Kanji).Single(Function(k) k.Name = "山")
+        For aRound As Integer = 1 To 3
+            aFrm.Button3.PerformClick()
+            While ActKanji(aFrm) IsNot Nothing
+                aFrm.TextBox1.Text = ActKanji(aFrm).FullName
+                aFrm.Button1.PerformClick()
+            End While
+        Next
+        Assert.Equal(3, aMountain.KnownValue)
+        Assert.Contains("knownval=""3""", File.ReadAllText(aFile))
+
+        aFrm.Button3.PerformClick()
+        Dim aKanji As Kanji = ActKanji(aFrm)
+        For aWrong As Integer = 1 To 7
+            aFrm.TextBox1.Text = "x"
+            aFrm.Button1.PerformClick()
+        Next
+        Assert.Equal(-3, aKanji.KnownValue)
+        Assert.Contains("knownval=""-3""", File.ReadAllText(aFile))
         aFrm.Dispose()
     End Sub
 
