@@ -198,6 +198,8 @@ Public Class FormTests
         aMenu(0).PerformClick()
         Assert.True(aMain.Visible)
         Assert.False(aMain.myIcon.Visible)
+        ' Restore disposes the tray form without its Closing, so its thread is stopped here.
+        aTray.GetType.GetField("myAbortThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(aTray, True)
         aMain.Dispose()
     End Sub
 
