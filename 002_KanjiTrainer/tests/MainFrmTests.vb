@@ -63,9 +63,9 @@ Public Class MainFrmTests
         aFrm.Dispose()
 
         aFrm = StartMainFrm(aDir)
-        Dim aLabels() As String = aFrm.MenuItem15.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray
-        Assert.Equal({"Beta", "Delta", "Gamma", "Omega"}, aLabels.Where(Function(l) Not l.StartsWith("Long")).ToArray)
-        Dim aLongLabel As MenuItem = aFrm.MenuItem15.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text.StartsWith("Long"))
+        Dim aItems() As MenuItem = aFrm.MenuItem15.MenuItems.Cast(Of MenuItem).ToArray
+        Assert.Equal({"Beta", "Delta", "Gamma", "Omega"}, aItems.Select(Function(m) m.Text).Where(Function(l) Not l.StartsWith("Long")).ToArray)
+        Dim aLongLabel As MenuItem = aItems.Single(Function(m) m.Text.StartsWith("Long"))
         Assert.EndsWith("...", aLongLabel.Text)
         Assert.Subset(New HashSet(Of String)(aLong), New HashSet(Of String)(aLongLabel.Text.TrimEnd("."c).Split(","c)))
         Assert.Equal(3, aLongLabel.Text.Split(","c).Length)
