@@ -32,7 +32,7 @@ Public Class Reg_Class
             ' Creates the program key under HKLM as soon as it is assigned, including from the
             ' constructor.
             Dim AK As RegistryKey = Registry.LocalMachine.CreateSubKey(Value)
-            AK = Nothing
+            AK.Close()
         End Set
     End Property
 

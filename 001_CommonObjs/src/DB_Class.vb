@@ -168,12 +168,13 @@ Public MustInherit Class DB_Class
         MyItemName.MyValue = MyItemName.MyValue
 
         Dim MyBufferedSQL As String
-        MyBufferedSQL = "update " & MyItemName.MyRefTableName & " set " & MyItemName.MyDBName & " = " & """" & Escape_Char34(MyItemName.MyValue) & """"
+        Dim MyParameters As New ArrayList
+        MyBufferedSQL = "update " & MyItemName.MyRefTableName & " set " & MyItemName.MyDBName & " = " & Add_Parameter(MyParameters, MyItemName.MyValue)
         If Len(MyWhereString) > 0 Then
             MyBufferedSQL = MyBufferedSQL & " where " & MyWhereString
         End If
 
-        Return Execute_SQL(MyBufferedSQL)
+        Return Execute_SQL(MyBufferedSQL, True, MyParameters)
     End Function
 
 #End Region
@@ -188,6 +189,7 @@ Public MustInherit Class DB_Class
         Dim ThisItem As DB_Item_Class
         Dim MyBufferdSQL As String
         Dim MyResult As DB_Result_Class
+        Dim MyParameters As New ArrayList
 
         'Generate the SQL String
         'Insert statement into table
@@ -211,15 +213,15 @@ Public MustInherit Class DB_Class
                     MyBufferdSQL = MyBufferdSQL & "0"
                 End If
             Else
-                MyBufferdSQL = MyBufferdSQL & Needs_Char34(ThisItem)
+                MyBufferdSQL = MyBufferdSQL & Needs_Char34(ThisItem, MyParameters)
             End If
             MyBufferdSQL = MyBufferdSQL & ", "
         Next
         'save everything and replace the last ", " by a ")"
         MyBufferdSQL = Mid(MyBufferdSQL, 1, Len(MyBufferdSQL) - 2)
         MyBufferdSQL = MyBufferdSQL & ")"
-        Execute_SQL(MyBufferdSQL)
-        If DoGetLastInsertedID Then
+        ' A failed insert returns 0, not the id of an earlier row.
+        If Execute_SQL(MyBufferdSQL, True, MyParameters) AndAlso DoGetLastInsertedID Then
             Execute_SQL2("select LAST_INSERT_ID()", MyResult)
             MyResult.FetchNext()
             Insert_Single_Row = MyResult.GetValue(0, TypeCode.Int32)
@@ -234,6 +236,7 @@ Public MustInherit Class DB_Class
         Dim ThisItem As DB_Item_Class
         Dim MyBufferdSQL As String
         Dim MyWhereString As String
+        Dim MyParameters As New ArrayList
 
         'Generate the SQL String
         MyBufferdSQL = "update " & Check_Get_Table_Name_Of_Items(MyItems) & " SET "
@@ -244,14 +247,14 @@ Public MustInherit Class DB_Class
         'fields
         For Each ThisItem In MyItems.Values
             If Not ThisItem.MyIsAutoIncrement Then
-                Check_Empty_Add_Item_Update(ThisItem, MyBufferdSQL)
+                Check_Empty_Add_Item_Update(ThisItem, MyBufferdSQL, MyParameters)
             End If
         Next
 
         'save everything and ...
         MyBufferdSQL = Mid(MyBufferdSQL, 1, Len(MyBufferdSQL) - 2) & MyWhereString
 
-        Return Execute_SQL(MyBufferdSQL)
+        Return Execute_SQL(MyBufferdSQL, True, MyParameters)
     End Function
 
     Public Function Update_Single_Row(ByVal MyItems As SortedList, Optional ByVal MyPrimaryKeyIndexInMyItems As Integer = 0) As Boolean
@@ -259,6 +262,7 @@ Public MustInherit Class DB_Class
         Dim ThisItem As DB_Item_Class
         Dim MyBufferdSQL As String
         Dim MyWhereString As String
+        Dim MyParameters As New ArrayList
 
         MyIndex = 0
 
@@ -267,9 +271,9 @@ Public MustInherit Class DB_Class
         For Each ThisItem In MyItems.Values
 
             If MyIndex = MyPrimaryKeyIndexInMyItems Then
-                MyWhereString = " where " & ThisItem.MyDBName & " = " & Needs_Char34(ThisItem)
+                MyWhereString = " where " & ThisItem.MyDBName & " = " & Needs_Char34(ThisItem, MyParameters)
             Else
-                MyBufferdSQL = MyBufferdSQL & ThisItem.MyDBName & "=" & Needs_Char34(ThisItem) & ", "
+                MyBufferdSQL = MyBufferdSQL & ThisItem.MyDBName & "=" & Needs_Char34(ThisItem, MyParameters) & ", "
             End If
 
             'increase index
@@ -279,7 +283,7 @@ Public MustInherit Class DB_Class
         'save everything and ...
         MyBufferdSQL = Mid(MyBufferdSQL, 1, Len(MyBufferdSQL) - 2) & MyWhereString
 
-        Return Execute_SQL(MyBufferdSQL)
+        Return Execute_SQL(MyBufferdSQL, True, MyParameters)
     End Function
     Public Function Update_Single_Row(ByVal MyItems() As String, ByVal MyValues() As String, ByVal MyTable As String, ByVal MyWhereClause As String) As Boolean
         Dim MyIndex As Integer
@@ -352,11 +356,11 @@ Public MustInherit Class DB_Class
             MyBufferdSQL = MyBufferdSQL & " where " & MyWhereClause
         End If
         If Len(OrderByClause) > 0 Then
-            If InStr(OrderByClause, "order by") = 0 Then
+            If InStr(LCase(OrderByClause), "order by") = 0 Then
                 OrderByClause = " order by " & OrderByClause
             End If
         End If
-        MyBufferdSQL = MyBufferdSQL & OrderByClause
+        MyBufferdSQL = MyBufferdSQL & " " & OrderByClause
         Execute_SQL2(MyBufferdSQL, MyResult)
 
         MyIndex = 0
@@ -364,8 +368,11 @@ Public MustInherit Class DB_Class
             If MyResult.HasRows Then
                 MyResult.FetchNext()
                 For Each ThisItem In MySelectItems.Values
-                    ThisItem.MyValue = Replace_Special_Chars(MyResult.GetValue(MyIndex, ThisItem.ValueType), Replace_Special_Chars_Direction.Replace_Hash2Unicode)
-                    MyIndex += 1
+                    ' Items without a name have no column in the select.
+                    If Len(ThisItem.MyDBName) > 0 Then
+                        ThisItem.MyValue = Replace_Special_Chars(MyResult.GetValue(MyIndex, ThisItem.ValueType), Replace_Special_Chars_Direction.Replace_Hash2Unicode)
+                        MyIndex += 1
+                    End If
                 Next
             End If
             MyResult.Close()
@@ -436,9 +443,9 @@ Public MustInherit Class DB_Class
         Next
     End Function
 
-    Private Sub Check_Empty_Add_Item_Update(ByRef MyItem As DB_Item_Class, ByRef MySQL As String)
+    Private Sub Check_Empty_Add_Item_Update(ByRef MyItem As DB_Item_Class, ByRef MySQL As String, ByVal MyParameters As ArrayList)
         If MyItem.MyDBName <> "" And MyItem.MyType <> "" Then
-            MySQL = MySQL & MyItem.MyDBName & " = " & Needs_Char34(MyItem) & ", "
+            MySQL = MySQL & MyItem.MyDBName & " = " & Needs_Char34(MyItem, MyParameters) & ", "
         End If
     End Sub
 
@@ -465,9 +472,9 @@ Public MustInherit Class DB_Class
         Select Case ThisItem
             Case "big", "int"
                 Needs_Char34 = False
-            Case "var", "lon", "med"
+            Case "var", "lon", "med", "tex", "cha", "enu"
                 Needs_Char34 = True
-            Case "dat"
+            Case "dat", "tim"
                 If UCase(ThisValue) = "NOW()" Then
                     Needs_Char34 = False
                 Else : Needs_Char34 = True
@@ -479,12 +486,25 @@ Public MustInherit Class DB_Class
         End Select
     End Function
 
-    Private Function Needs_Char34(ByVal MyItem As DB_Item_Class) As String
-        If Needs_Char34(MyItem.MyType, MyItem.MyValue) Then
-            Needs_Char34 = """" & Escape_Char34(MyItem.MyValue) & """"
+    ''' <summary>
+    ''' The item's value as a parameter of the statement; only NOW() for a date or time stays in
+    ''' the SQL text.
+    ''' </summary>
+    Private Function Needs_Char34(ByVal MyItem As DB_Item_Class, ByVal MyParameters As ArrayList) As String
+        If Needs_Char34(MyItem.MyType, MyItem.MyValue) Or UCase(MyItem.MyValue) <> "NOW()" Then
+            Needs_Char34 = Add_Parameter(MyParameters, MyItem.MyValue)
         Else
-            Needs_Char34 = Escape_Char34(MyItem.MyValue)
+            Needs_Char34 = MyItem.MyValue
         End If
+    End Function
+
+    ''' <summary>
+    ''' Adds the value as the next parameter (@p0, @p1, ...) in the form quoted text is stored in:
+    ''' quotes as &amp;#34;, non-ASCII characters as &amp;#NNN;. Returns the parameter's name.
+    ''' </summary>
+    Private Function Add_Parameter(ByVal MyParameters As ArrayList, ByVal MyValue As String) As String
+        MyParameters.Add(Replace_Special_Chars(Escape_Char34(MyValue)))
+        Return "@p" & (MyParameters.Count - 1)
     End Function
     Protected Function Escape_String(ByVal MyStr As String) As String
         ' first escape the backslash
@@ -529,10 +549,6 @@ Public MustInherit Class DB_Class
         Dim myXMLWrapper As New XMLWrapperClass
         Dim myNode As Xml.XmlNode
 
-        If System.IO.File.Exists(MyConfDBFilePath) Then
-            System.IO.File.Delete(MyConfDBFilePath)
-        End If
-
         myNode = myXMLWrapper.InitNewXMLDocument("DATABASE", "utf-8")
         XMLWrapperClass.AddElement(myNode, "HOSTNAME", MyServerIP, "")
         XMLWrapperClass.AddElement(myNode, "USERNAME", MyDB_Username, "")
@@ -570,7 +586,7 @@ Public MustInherit Class DB_Class
     Public MustOverride Function StartTransaction() As Boolean
     Public MustOverride Function EndTransaction(ByVal DoCommit As Boolean) As Boolean
 
-    Public MustOverride Function Execute_SQL(ByRef MyString As String, Optional ByVal DoCommit As Boolean = True) As Boolean
+    Public MustOverride Function Execute_SQL(ByRef MyString As String, Optional ByVal DoCommit As Boolean = True, Optional ByVal MyParameters As ArrayList = Nothing) As Boolean
     Public MustOverride Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = 0) As Boolean
 
 

@@ -25,6 +25,7 @@ Public Class DB_Class_MySQL
         Get
             ' Connecting, Executing and Fetching count as connected, so no reconnect is tried
             ' while the connection is busy.
+            If MyActiveConnection Is Nothing Then Return False
             Select Case MyActiveConnection.State
                 Case ConnectionState.Closed, ConnectionState.Broken
                     Return False
@@ -98,10 +99,13 @@ Public Class DB_Class_MySQL
             Return -1
         Else
             ret = MyConnections.Count
+            ' The cursor handle is the table key: the number of connections before the add, or the
+            ' next free key above it once a cursor below has been closed. The first connection is 0.
+            While MyConnections.ContainsKey(ret)
+                ret += 1
+            End While
             MyCurrentCursor = ret
-            ' The cursor handle is the table key, equal to the number of connections before the
-            ' add. The first connection is 0.
-            MyConnections.Add(MyConnections.Count, MyActiveConnection)
+            MyConnections.Add(ret, MyActiveConnection)
         End If
         Return ret
     End Function
@@ -164,7 +168,7 @@ Public Class DB_Class_MySQL
     End Function
 
     'execute SQL
-    Public Overrides Function Execute_SQL(ByRef MyString As String, Optional DoCommit As Boolean = True) As Boolean
+    Public Overrides Function Execute_SQL(ByRef MyString As String, Optional DoCommit As Boolean = True, Optional ByVal MyParameters As ArrayList = Nothing) As Boolean
         Dim MyMySQLCommand As MySqlCommand
         Dim MyException As System.Exception
         WaitForExecution()
@@ -179,6 +183,11 @@ Public Class DB_Class_MySQL
         ' Escape_String runs first, then characters above 127 become numeric entities. The SQL
         ' text sent is always 7-bit.
         MyMySQLCommand.CommandText = GetCommandText(MyString)
+        If Not MyParameters Is Nothing Then
+            For MyIndex As Integer = 0 To MyParameters.Count - 1
+                MyMySQLCommand.Parameters.AddWithValue("@p" & MyIndex, MyParameters(MyIndex))
+            Next
+        End If
         Try
             MyMySQLCommand.ExecuteNonQuery()
             If Not MyMySQLCommand.Transaction Is Nothing Then
@@ -203,6 +212,7 @@ Public Class DB_Class_MySQL
         If Not ActiveConnectionIsConnected Then
             If Not Connect_DB() Then
                 Execute_SQL2 = False
+                MyResult = New DB_Result_Class_MySQL
                 MyQueryActive = False
                 Exit Function
             End If
@@ -284,7 +294,7 @@ Public Class DB_Class_MySQL
                         ' so the result is "abäc".
                         MyStr = Mid(MyStr, 1, MyLeft - 1) & ChrW(CInt(Val(Mid(MyStr, MyLeft + 2, MyRight - 3)))) & Mid(MyStr, MyRight + 1)
                     End If
-                    MyLeft = InStr(MyStr, "&#")
+                    MyLeft = InStr(MyLeft + 1, MyStr, "&#")
                 End While
         End Select
         Replace_Special_Chars = MyStr
@@ -344,13 +354,13 @@ Public Class DB_Class_MySQL
         Dim MyColumnString As String
         Dim MyKeyColumn As String
         Dim MySQLstring As String
-        'prevent the known error "Specified key was too long; max key length is 1000 bytes"
+        'the key types of DESC: PRI, UNI and MUL (a plain index)
         If InStr(UCase(MyKeyName), "UNIQUE") <> 0 Then
             MyKeyType = "UNIQUE"
         Else
             If UCase(MyKeyType) = "PRI" Then MyKeyType = "PRIMARY"
             If UCase(MyKeyType) = "UNI" Then MyKeyType = "UNIQUE"
-            If UCase(MyKeyType) = "MUL" Then MyKeyType = "FULLTEXT"
+            If UCase(MyKeyType) = "MUL" Then MyKeyType = ""
         End If
         'check wether key exists. Mysql does not give an error if we insert an already existing key. it simply replaces the key.
         If KeyExists(MyTableName, MyKeyName) Then
@@ -366,7 +376,7 @@ Public Class DB_Class_MySQL
 
             Return Execute_SQL(MySQLstring)
         Else
-            Return Execute_SQL("create " & MyKeyType & " index " & MyKeyName & " on " & MyTableName & " (" & MyColumnName & ")")
+            Return Execute_SQL(IIf(MyKeyType = "PRIMARY", "alter table " & MyTableName & " add PRIMARY KEY", "create " & MyKeyType & " index " & MyKeyName & " on " & MyTableName) & " (" & MyColumnName & ")")
         End If
     End Function
 

@@ -7,16 +7,16 @@ Partial Public Class DB_Result_Class_MySQL
 
   Public Overrides ReadOnly Property HasRows() As Boolean
     Get
-      Return MyObj.HasRows
+      Return Not MyObj Is Nothing AndAlso MyObj.HasRows
     End Get
   End Property
 
   Public Overrides Sub Close()
-    MyObj.Close()
+    If Not MyObj Is Nothing Then MyObj.Close()
   End Sub
 
   Public Overrides Function FetchNext() As Boolean
-    Return MyObj.Read
+    Return Not MyObj Is Nothing AndAlso MyObj.Read
   End Function
 
   Public Overrides Function GetFieldType(ByVal MyIndex As Integer) As System.Type
@@ -26,6 +26,9 @@ Partial Public Class DB_Result_Class_MySQL
 
   Public Overrides Function GetValue(ByVal MyIndex As Integer, ByVal MyType As TypeCode) As Object
     Try
+      ' A NULL field reads as the type's empty value, without a message: "" as text, otherwise
+      ' Nothing, which the caller takes as 0, False or the default Date.
+      If MyType <> TypeCode.DBNull AndAlso MyObj.IsDBNull(MyIndex) Then Return IIf(MyType = TypeCode.String, "", Nothing)
       Select Case MyType
         Case TypeCode.Boolean
           Dim value As Object
@@ -84,7 +87,7 @@ Partial Public Class DB_Result_Class_MySQL
 
       End Select
     Catch ex As Exception
-      ' Any read or conversion error is shown to the user and cleared, and the function then
+      ' Any other read or conversion error is shown to the user and cleared, and the function then
       ' returns Nothing.
       MsgBox(Err.Description)
       Err.Clear()

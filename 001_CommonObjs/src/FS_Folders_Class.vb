@@ -36,9 +36,9 @@ Public Class FS_Folders_Class
 			Return MyAnz_Files
 		End Get
 	End Property
-	ReadOnly Property Total_FileSize() As Integer
+	ReadOnly Property Total_FileSize() As Long
 		Get
-			Return CInt(MyTotalFileSize)
+			Return MyTotalFileSize
 		End Get
 	End Property
 
@@ -83,7 +83,7 @@ Public Class FS_Folders_Class
 			End If
 
 			'SUBFOLDERS
-			Read_Subfolder(MyStartFolder, MyXMLWriter, EnterFilesInXML)
+			Read_Subfolder(MyStartFolder, MyXMLWriter, EnterFilesInXML, Not DoNotEnterRootFolder)
 
 			Return True
 		End If
@@ -100,12 +100,12 @@ Public Class FS_Folders_Class
 
 
 	''' <summary>
-	''' Returns the item at the pointer and moves past it. Returns False once every counted folder
+	''' Returns the item at the pointer and moves past it. Returns False once every listed folder
 	''' has been read.
 	''' </summary>
 	Function Get_Next_Folder(ByRef MySubFolder As SubFolder_Type) As Boolean
 
-		If MyActIndexPointer < MyAnz_Subfolders Then
+		If MyActIndexPointer < MySubfolders.Count Then
 
 			MySubFolder = CType(MySubfolders.Item(MyActIndexPointer), SubFolder_Type)
 			Move_Next()
@@ -119,7 +119,8 @@ Public Class FS_Folders_Class
 
 	Private Sub Read_Subfolder(ByRef MyFolder As String, _
 	Optional ByRef MyXMLWriter As XmlTextWriter = Nothing, _
-	Optional ByRef EnterFilesInXML As Boolean = False)
+	Optional ByRef EnterFilesInXML As Boolean = False, _
+	Optional ByVal DoCloseFolder As Boolean = True)
 
 		' Raised on entry and lowered on exit, so MyAct_Depth is the depth of the folders listed
 		' in this call.
@@ -172,8 +173,8 @@ Public Class FS_Folders_Class
 		If Not MyXMLWriter Is Nothing Then
 			' Closes the FOLDER element that EnterInListXML opened just before this call, so each
 			' EnterInListXML must be followed by its Read_Subfolder. An early Exit For still
-			' reaches this line.
-			MyXMLWriter.WriteEndElement()
+			' reaches this line. A root folder that was not entered has no element to close.
+			If DoCloseFolder Then MyXMLWriter.WriteEndElement()
 			MyXMLWriter.Flush()
 		End If
 

@@ -272,12 +272,12 @@ Public Class Winamp_Class
         Dim MyTmp As Integer
         Dim MyTmpString As String
 
+        If MyWinampProcess Is Nothing Then Return 0
         If MyMode = WinampGetTrackAttribs.GetActPosition Or MyMode = WinampGetTrackAttribs.GetActTrackLength Then
             ' The enum values double as the wParam mode: GetActPosition is 0 (position in
             ' milliseconds), GetActTrackLength is 1 (length in seconds), so their order must stay.
             MyTmp = SendMessage(MyWinampProcess.MainWindowHandle.ToInt32, WM_USER, MyMode, IPC_GETOUTPUTTIME)
         Else
-            If MyWinampProcess Is Nothing Then Return 0
             ' Process caches MainWindowTitle; without Refresh the title would never change.
             MyWinampProcess.Refresh()
             MyTmpString = MyWinampProcess.MainWindowTitle
@@ -288,9 +288,9 @@ Public Class Winamp_Class
                 MyWinampLastTitle = MyTmpString
                 If MyMode = WinampGetTrackAttribs.GetActTrackNumber Then
                     ' The track number is the text before the first dot, e.g. "12. Artist - Song -
-                    ' Winamp" gives 12.
-                    MyTmpString = Mid(MyTmpString, 1, InStr(MyTmpString, ".") - 1)
-                    MyTmp = CInt(MyTmpString)
+                    ' Winamp" gives 12; a title without one gives 0.
+                    MyTmpString = Mid(MyTmpString, 1, Math.Max(InStr(MyTmpString, ".") - 1, 0))
+                    MyTmp = CInt(Val(MyTmpString))
                 End If
                 If MyMode = WinampGetTrackAttribs.GetActTrackTitle Then
                     ' Skips the dot and the space after it and drops the suffix, e.g. "12. Artist
@@ -307,7 +307,8 @@ Public Class Winamp_Class
 
     Public Function GetPlaylistAttribs(ByVal MyMode As WinampGetPlaylistAttribs) As Integer
         ' Unlike the other getters this does not call StartWinamp, so it works on the process
-        ' found by an earlier call.
+        ' found by an earlier call, and gives 0 without one.
+        If MyWinampProcess Is Nothing Then Return 0
         Select Case MyMode
             Case WinampGetPlaylistAttribs.GetPLLength
                 GetPlaylistAttribs = SendMessage(MyWinampProcess.MainWindowHandle.ToInt32, WM_USER, 0, IPC_GETLISTLENGTH)

@@ -50,8 +50,7 @@ Public Class XMLWrapperClass
             ' An empty argument reuses the stored path. If no path was ever set, Save fails and
             ' False is returned.
             If thisFilePath.Length > 0 Then myFilePath = thisFilePath
-            ' An existing file is deleted first, so if Save then fails the old file is gone.
-            If File.Exists(myFilePath) Then File.Delete(myFilePath)
+            ' Save overwrites an existing file; a document it refuses leaves the file as it was.
             XMLDoc.Save(myFilePath)
             SaveXML_File = True
         Catch ex As Exception

@@ -309,7 +309,7 @@ Public Class DictResource
         For Each aKanji In myKanjis
             aKanjiNode = XMLWrapperClass.AddElement(aNode, "KANJI", "", "")
             XMLWrapperClass.AddAttribute(aKanjiNode, "name", aKanji.Name, "fullname", aKanji.FullName)
-            XMLWrapperClass.AddAttribute(aKanjiNode, "type", Kanji.KanjiType2Str(aKanji.Type), "", "")
+            XMLWrapperClass.AddAttribute(aKanjiNode, "type", Kanji.KanjiType2Str(aKanji.Type), "knownval", aKanji.KnownValue.ToString)
             aReadingsNode = XMLWrapperClass.AddElement(aKanjiNode, "READINGS", "", "")
             For Each aReading In aKanji.Readings
                 XMLWrapperClass.AddElement(aReadingsNode, "READING", aReading, "")

@@ -139,7 +139,8 @@ Partial Public Class MainFrm
     Private myRecentDicts As New RecentDicts(Me)
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
-        Me.Dispose(True)
+        ' Closing saves the settings.
+        Me.Close()
 
     End Sub
 
@@ -545,7 +546,7 @@ Partial Public Class MainFrm
             If Not myTrayModeFrm Is Nothing Then
                 myTrayModeFrm.Dispose()
             End If
-            End
+            Me.Close()
 
         ElseIf aText = "Restore" Then
             If Not myTrayModeFrm Is Nothing Then

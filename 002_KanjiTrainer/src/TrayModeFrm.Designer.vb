@@ -6,6 +6,8 @@ Partial Class TrayModeFrm
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Stops the display thread also when the form is disposed without closing (tray menu Restore).
+        myAbortThread = True
         If disposing Then
             If Not (components Is Nothing) Then
                 components.Dispose()

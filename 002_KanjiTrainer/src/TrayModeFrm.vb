@@ -53,10 +53,12 @@ Public Class TrayModeFrm
                 If myIsPlaying And myStepState = ShowState.SHOW_KANJI Then
                     ' The list needs at least one item, or Item(0) throws.
                     myActKanji = CType(myKanjis.Item(myIndex), Kanji)
-                    Label1.Text = myActKanji.FullName
-                    Label2.Text = ""
-                    Label3.Text = ""
-                    Me.Refresh()
+                    ShowOnForm(Sub()
+                                   Label1.Text = myActKanji.FullName
+                                   Label2.Text = ""
+                                   Label3.Text = ""
+                                   Me.Refresh()
+                               End Sub)
                     ' The index wraps to 0 after the last item. With Count 5, index 4 becomes 0.
                     myIndex = IIf(myIndex >= myKanjis.Count - 1, 0, myIndex + 1)
                     myStepState = ShowState.SHOW_TRANSLATION
@@ -67,9 +69,11 @@ Public Class TrayModeFrm
                     Thread.Sleep((myIntervalSec * 1000) * 0.4)
                 End If
                 If myIsPlaying And myStepState = ShowState.SHOW_TRANSLATION Then
-                    Label2.Text = spaceString(myActKanji.Reading)
-                    Label3.Text = myActKanji.Translation(myMainFrm.ActTransLangCode)
-                    Me.Refresh()
+                    ShowOnForm(Sub()
+                                   Label2.Text = spaceString(myActKanji.Reading)
+                                   Label3.Text = myActKanji.Translation(myMainFrm.ActTransLangCode)
+                                   Me.Refresh()
+                               End Sub)
                     myStepState = ShowState.SHOW_KANJI
                 End If
                 If myIsPlaying Then
@@ -81,6 +85,17 @@ Public Class TrayModeFrm
                 Thread.Sleep(10)
             End If
         Loop
+    End Sub
+
+    ''' <summary>
+    ''' Runs thisShow on the form's own thread, which owns the labels. Once the form closes or is
+    ''' disposed nothing is shown, and the loop ends at its next check.
+    ''' </summary>
+    Private Sub ShowOnForm(ByVal thisShow As MethodInvoker)
+        Try
+            If Not myAbortThread Then Me.Invoke(thisShow)
+        Catch ex As Exception When myAbortThread
+        End Try
     End Sub
 
     Private Function spaceString(ByVal thisStr As String) As String

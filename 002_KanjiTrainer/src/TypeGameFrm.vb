@@ -112,7 +112,7 @@ Public Class TypeGameFrm
         nextKanjiStr = Label4.Text & thisStr
 
         ' Check input char
-        If actKanjiStr.Substring(0, nextKanjiStr.Length) = nextKanjiStr Then
+        If actKanjiStr.StartsWith(nextKanjiStr, StringComparison.Ordinal) Then
             Label4.Text &= thisStr
 
             ' Correct Kanji
@@ -172,6 +172,7 @@ Public Class TypeGameFrm
     ''' Creates Array of Chars. This Array is Mixed with Random.
     ''' </summary>
     Private Sub CreateSingleKanjis()
+        Dim aRandom As New Random
         Me.mySingleKanjiList.Clear()
         Me.myToLearnKanjiList.Clear()
 
@@ -187,7 +188,7 @@ Public Class TypeGameFrm
                         ' Inserting at a random index shuffles the tiles. Because Next excludes
                         ' its upper bound, a new tile always lands before an existing one, never
                         ' at the end.
-                        Dim pos As Integer = CInt(IIf(mySingleKanjiList.Count = 0, 0, (New Random).Next(0, mySingleKanjiList.Count)))
+                        Dim pos As Integer = CInt(IIf(mySingleKanjiList.Count = 0, 0, aRandom.Next(0, mySingleKanjiList.Count)))
                         Dim newSingleGameKanji As New GameKanji.SingleGameKanji(myChar, actGameKanji)
                         mySingleKanjiList.Insert(pos, newSingleGameKanji)
 
