@@ -80,6 +80,16 @@ Public Class DatabaseTests
         Assert.True(aDB.CreateField(aTable, "extra", "varchar(10)", "x", True, ""))
         Assert.True(aDB.DeleteField(aTable, "extra"))
         Assert.False(aDB.FieldExists(aTable, "extra"))
+
+        ' A primary key added to a table without one, and a plain index on a number.
+        Dim aPlain As String = aTable & "_plain"
+        Assert.True(aDB.Execute_SQL("create table " & aPlain & " (a int NOT NULL DEFAULT 0, b int NOT NULL DEFAULT 0)"))
+        Assert.Empty(AnswerBoxes(Sub()
+                                     Assert.True(aDB.CreateKey(aPlain, "PRIMARY", "a", "PRI"))
+                                     Assert.True(aDB.CreateKey(aPlain, "idx_b", "b", "MUL"))
+                                 End Sub))
+        Assert.True(aDB.KeyExists(aPlain, "PRIMARY", "a"))
+        Assert.True(aDB.KeyExists(aPlain, "idx_b", "b"))
         aDB.Execute_SQL("drop database " & aName)
         aDB.Disconnect_DB()
     End Sub
@@ -89,14 +99,21 @@ Public Class DatabaseTests
     Public Sub InsertsSelectsUpdatesAndDeletesRows()
         Dim aDB As DB_Class_MySQL = Connect()
         Dim aTable As String = NewItemsTable(aDB)
+        Assert.True(aDB.CreateField(aTable, "note", "text", "", True, ""))
         Dim aItems As New DB_Table_Class(aTable, aDB)
-        Assert.Equal(3, aItems.AnzDBitems)
+        Assert.Equal(4, aItems.AnzDBitems)
         Assert.Equal("none", CType(aItems.MyDBItems(aItems.Get_Index("NAME")), DB_Item_Class).EmptyValue)
         aItems.MyDBItems(aItems.Get_Index("name")).MyValue = "漢字 ä ""q"""
         aItems.MyDBItems(aItems.Get_Index("num")).MyValue = "5"
         Assert.Equal(1, aDB.Insert_Single_Row(aItems.MyDBItems))
         aItems.MyDBItems(aItems.Get_Index("name")).MyValue = "second"
+        aItems.MyDBItems(aItems.Get_Index("note")).MyValue = "two words"
         Assert.Equal(2, aDB.Insert_Single_Row(aItems.MyDBItems))
+        ' A failed insert gives 0.
+        aItems.MyDBItems(aItems.Get_Index("id")).MyValue = "1"
+        Dim aId As Integer = -1
+        Assert.Single(AnswerBoxes(Sub() aId = aDB.Insert_Single_Row(aItems.MyDBItems)))
+        Assert.Equal(0, aId)
 
         ' Non-ASCII text is stored as &#NNN; and read back as it was.
         Dim aRaw As DB_Result_Class = aDB.Select_Data("name", aTable, "id = 1")
@@ -105,6 +122,14 @@ Public Class DatabaseTests
         aRaw.Close()
         Assert.Equal("漢字 ä ""q""", aDB.Get_Single_String_Value("name", aTable, "id = 1"))
         Assert.Equal(5, aDB.Get_Single_Num_Value("num", aTable, "id = 2"))
+        Assert.Equal("", aDB.Get_Single_String_Value("note", aTable, "id = 1"))
+        Assert.Equal("two words", aDB.Get_Single_String_Value("note", aTable, "id = 2"))
+        ' NULL reads as 0, without a message.
+        Assert.Empty(AnswerBoxes(Sub() Assert.Equal(0, aDB.Get_Single_Num_Value("max(num)", aTable, "num > 100"))))
+        ' An "&#" without its ";" is left as it is.
+        Dim aDecode = Task.Run(Function() aDB.Replace_Special_Chars("5 &# 6 &#228;", DB_Class.Replace_Special_Chars_Direction.Replace_Hash2Unicode))
+        Assert.True(aDecode.Wait(10000))
+        Assert.Equal("5 &# 6 ä", aDecode.Result)
         Assert.Equal("漢字 ä ""q""", aDB.Replace_Special_Chars(aDB.Replace_Special_Chars("漢字 ä ""q"""), DB_Class.Replace_Special_Chars_Direction.Replace_Hash2Unicode))
 
         aItems.EmptyAllValues()
@@ -113,6 +138,12 @@ Public Class DatabaseTests
         aItems.MyDBItems(aItems.Get_Index("num")).MyValue = "9"
         Assert.True(aDB.Update_Single_Row(aItems.MyDBItems, "id = 2"))
         Assert.Equal(9, aDB.Get_Single_Num_Value(aItems.MyDBItems(aItems.Get_Index("num")), "id = 2"))
+        ' An item without a name is skipped when the row is loaded.
+        Dim aSelect As New SortedList From {{0, aItems.MyDBItems(aItems.Get_Index("name"))}, {1, New DB_Item_Class(0, "", "", "", False, aTable, Nothing, False)}, {2, aItems.MyDBItems(aItems.Get_Index("num"))}}
+        aItems.EmptyAllValues()
+        Assert.Empty(AnswerBoxes(Sub() aDB.Select_Data(aSelect, "id = 2", True)))
+        Assert.Equal("second", aItems.MyDBItems(aItems.Get_Index("name")).MyValue)
+        Assert.Equal("9", aItems.MyDBItems(aItems.Get_Index("num")).MyValue)
         Assert.Equal(1, aDB.GetCount(aTable, "num > 5"))
         Assert.Equal(2, aDB.GetCount(aTable, ""))
 
@@ -147,6 +178,13 @@ Public Class DatabaseTests
         Assert.True(aDB.CloseCursor(1))
         Assert.Equal(0, aDB.CurrentCursor)
         Assert.False(aDB.CursorExists(1))
+        ' A cursor made after closing one below the last gets a key of its own.
+        Assert.Equal(1, aDB.CreateCursor())
+        Assert.Equal(2, aDB.CreateCursor())
+        Assert.True(aDB.CloseCursor(1, 2))
+        Assert.Equal(3, aDB.CreateCursor())
+        Assert.Equal(3, aDB.CursorCount)
+        Assert.True(aDB.CloseCursor(3) And aDB.CloseCursor(2))
 
         Assert.True(aDB.StartTransaction())
         Assert.True(aDB.Execute_SQL("insert into " & aTable & " (name) values (""gone"")"))
@@ -163,6 +201,16 @@ Public Class DatabaseTests
         Assert.Single(AnswerBoxes(Sub() aOK = aDB.SelectActiveDatabase(myDBName & "_none")))
         Assert.False(aOK)
         Assert.Equal(myDBName, aDB.DB_DBName)
+
+        ' A key check on a missing table, and a query on an instance with no server, report
+        ' failure; the next query still runs.
+        aOK = True
+        Assert.Single(AnswerBoxes(Sub() aOK = aDB.KeyExists(aTable & "_none")))
+        Assert.False(aOK)
+        aOK = True
+        Assert.Single(AnswerBoxes(Sub() aOK = New DB_Class_MySQL().Execute_SQL("select 1")))
+        Assert.False(aOK)
+        Assert.True(aDB.Execute_SQL("select 1"))
         aDB.Disconnect_DB()
     End Sub
 

@@ -59,6 +59,26 @@ Public Class FolderTests
         Assert.Equal("3", aDoc.SelectSingleNode("//FOLDER[@NAME='a11']/@FOLDER_DEPTH").Value)
         Assert.Equal(2, aWalker.Anz_Files)
         Assert.Equal(8, aWalker.Total_FileSize)
+        ' XML mode keeps no list.
+        Assert.Empty(Walk(aWalker))
+
+        ' Without the root folder, the caller's element stays open for the caller to close.
+        aText = New StringWriter
+        aWriter = New XmlTextWriter(aText)
+        aWriter.WriteStartElement("WALK")
+        Assert.True(aWalker.Read_Subfolders(aRoot, 1, -1, True, Nothing, aWriter))
+        aWriter.WriteEndElement()
+        aWriter.Flush()
+        aDoc.LoadXml(aText.ToString)
+        Assert.Equal({"a", "b"}, aDoc.SelectNodes("/WALK/FOLDER/@NAME").Cast(Of XmlNode).Select(Function(n) n.Value).ToArray)
+
+        ' Sizes past 2 GB add up (a sparse file).
+        Using aBig As New FileStream(Path.Combine(aRoot, "b", "big.bin"), FileMode.Create)
+            aBig.SetLength(3L << 30)
+        End Using
+        Assert.True(aWalker.Read_Subfolders(Path.Combine(aRoot, "b"), -1, -1, False, Nothing, New XmlTextWriter(New StringWriter), True))
+        Assert.Equal(3L << 30, aWalker.Total_FileSize)
+        File.Delete(Path.Combine(aRoot, "b", "big.bin"))
     End Sub
 
 End Class

@@ -69,6 +69,11 @@ Public Class FormsResWinampTests
         File.WriteAllText(aM3U, aTrack & vbCrLf)
         aWinamp.GetTracksFromM3U(aM3U, aTracks)
         Assert.Equal(3, aTracks.Count)
+
+        ' Without a player path no process is started, and the getters give 0.
+        Dim aNoPlayer As New Winamp_Class("", aDir)
+        Assert.Equal(0, aNoPlayer.GetTrackAttribs(Winamp_Class.WinampGetTrackAttribs.GetActPosition))
+        Assert.Equal(0, aNoPlayer.GetPlaylistAttribs(Winamp_Class.WinampGetPlaylistAttribs.GetPLLength))
     End Sub
 
 End Class

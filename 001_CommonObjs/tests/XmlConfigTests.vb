@@ -45,6 +45,10 @@ Public Class XmlConfigTests
         Assert.False(New XMLWrapperClass().ReadXML_Str("<open>", aError))
         Assert.IsAssignableFrom(Of XmlException)(aError)
         Assert.False(New XMLWrapperClass().ReadXML_File(TempFile("missing.xml")))
+        ' A document that cannot be saved leaves the file as it was.
+        Dim aSaved As String = File.ReadAllText(aFile)
+        Assert.False(New XMLWrapperClass().SaveXML_File(aFile))
+        Assert.Equal(aSaved, File.ReadAllText(aFile))
     End Sub
 
     ' C2

@@ -50,6 +50,12 @@ Public Class FormTests
         aFrm.OpenDict(aFile)
         Assert.Equal("Made", aFrm.TextBox1.Text)
         Assert.Equal({"水|みず  すい|noun", "飲む|のむ|verb"}, aFrm.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray)
+        ' A dictionary opened and saved again keeps its ratings.
+        Dim aNature As String = WriteFile(aDir, "a.xml", NatureDict)
+        aFrm.OpenDict(aNature)
+        aFrm.SaveDictFile(aNature)
+        Assert.Contains("knownval=""2""", File.ReadAllText(aNature))
+        Assert.Contains("knownval=""-1""", File.ReadAllText(aNature))
         aFrm.Dispose()
         aMain.Dispose()
     End Sub
@@ -156,6 +162,18 @@ Public Class FormTests
         Next
         Assert.Equal("3 Kanjis left.", aFrm.Label5.Text)
         Assert.Equal({"山", "火", "食"}, aTiles())
+
+        ' Past the last word a tile click changes nothing.
+        Dim aLeft As ArrayList = CType(GetField(aFrm, "myToLearnKanjiList"), ArrayList)
+        aWord = CType(GetField(aFrm, "myActKanji"), GameKanji)
+        aLeft.Clear()
+        aLeft.Add(aWord)
+        For Each aChar As Char In Kanji.ReplaceHiragana(aWord.Kanji.FullName, "")
+            CType(aFrm.Panel1.Controls.Cast(Of Control).First(Function(c) c.Text = aChar), Button).PerformClick()
+        Next
+        Assert.Empty(aLeft)
+        CType(aFrm.Panel1.Controls(0), Button).PerformClick()
+        Assert.Equal(aWord.Kanji.FullName, aFrm.Label4.Text)
         aFrm.Close()
         Assert.Equal("ks", MainClass.myConfig.GetValue("GameMode", "rs"))
         aMain.Dispose()
@@ -174,12 +192,17 @@ Public Class FormTests
         AnswerBoxes(Sub() aMain.MenuItem23.PerformClick())
         Assert.False(aMain.Visible)
         Dim aTray As TrayModeFrm = CType(GetField(aMain, "myTrayModeFrm"), TrayModeFrm)
+        ' The labels are set on the form's own thread.
+        Dim aThreads As New List(Of Integer)
+        AddHandler aTray.Label3.TextChanged, Sub() aThreads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         Assert.True(WaitFor(Function() aTray.Label1.Text <> "" AndAlso aTray.Label3.Text <> ""))
         Dim aKanji As Kanji = CType(GetField(aTray, "myActKanji"), Kanji)
         Assert.Equal(aKanji.FullName, aTray.Label1.Text)
         Assert.Equal(String.Join(" ", aKanji.Reading.Select(Function(c) c.ToString)), aTray.Label2.Text)
         Assert.Equal(aKanji.Translation("en"), aTray.Label3.Text)
         Assert.True(WaitFor(Function() aTray.Label1.Text <> aKanji.FullName))
+        Assert.NotEmpty(aThreads)
+        Assert.All(aThreads, Sub(thisId) Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, thisId))
 
         aTray.Button1.PerformClick()
         WaitFor(Function() False, 2)
@@ -198,8 +221,8 @@ Public Class FormTests
         aMenu(0).PerformClick()
         Assert.True(aMain.Visible)
         Assert.False(aMain.myIcon.Visible)
-        ' Restore disposes the tray form without its Closing, so its thread is stopped here.
-        aTray.GetType.GetField("myAbortThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(aTray, True)
+        ' Restore disposes the tray form, which stops its thread.
+        Assert.True(WaitFor(Function() Not CType(GetField(aTray, "myShowDelayThread"), Threading.Thread).IsAlive))
         aMain.Dispose()
     End Sub
 
