@@ -82,9 +82,7 @@ Public Class DB_Table_Class
                 MyNull = False
                 If UCase(MyRes.GetValue(2, TypeCode.String)) = "YES" Then MyNull = True
                 MyInitValue = MyRes.GetValue(3, TypeCode.String)
-                ' A NULL default, as an auto_increment column has, is read as "".
-                MyDefault = ""
-                If Not MyRes.MyObj.IsDBNull(4) Then
+                If TypeName(MyRes.GetValue(4, TypeCode.String)) <> "DBNull" Then
                     MyDefault = Format(MyRes.GetValue(4, TypeCode.String), "")
                 End If
                 MyType = MyRes.GetValue(5, TypeCode.String)
