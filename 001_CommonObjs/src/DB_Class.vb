@@ -165,8 +165,6 @@ Public MustInherit Class DB_Class
 
     Public Function Set_Single_String_Value(ByRef MyItemName As DB_Item_Class, _
                                             Optional ByRef MyWhereString As String = "") As Boolean
-        MyItemName.MyValue = MyItemName.MyValue
-
         Dim MyBufferedSQL As String
         Dim MyParameters As New ArrayList
         MyBufferedSQL = "update " & MyItemName.MyRefTableName & " set " & MyItemName.MyDBName & " = " & Add_Parameter(MyParameters, MyItemName.MyValue)

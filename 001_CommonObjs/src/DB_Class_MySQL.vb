@@ -1,4 +1,3 @@
-Imports ADODB
 Imports System.Data
 Imports MySql.Data.MySqlClient
 
@@ -122,10 +121,8 @@ Public Class DB_Class_MySQL
     End Function
 
     Public Overrides Function SetCurrentCursor(ByVal MyCursor As Integer) As Boolean
-        Dim MyConnection As MySqlConnection
         If MyConnections.ContainsKey(MyCursor) = False Then Return False
-        MyConnection = MyConnections.Item(MyCursor)
-        MyActiveConnection = MyConnection
+        MyActiveConnection = MyConnections.Item(MyCursor)
         MyCurrentCursor = MyCursor
         Return True
     End Function
@@ -152,7 +149,6 @@ Public Class DB_Class_MySQL
     End Function
 
     Public Overrides Function StartTransaction() As Boolean
-        MyTransaction = Nothing
         MyTransaction = MyActiveConnection.BeginTransaction
         Return True
     End Function
@@ -170,7 +166,6 @@ Public Class DB_Class_MySQL
     'execute SQL
     Public Overrides Function Execute_SQL(ByRef MyString As String, Optional DoCommit As Boolean = True, Optional ByVal MyParameters As ArrayList = Nothing) As Boolean
         Dim MyMySQLCommand As MySqlCommand
-        Dim MyException As System.Exception
         WaitForExecution()
         If Not ActiveConnectionIsConnected Then
             If Not Connect_DB() Then
@@ -207,7 +202,6 @@ Public Class DB_Class_MySQL
 
     Public Overrides Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = Nothing) As Boolean
         Dim MyMySQLCommand As MySqlCommand
-        Dim MyException As System.Exception
         WaitForExecution()
         If Not ActiveConnectionIsConnected Then
             If Not Connect_DB() Then
@@ -272,7 +266,7 @@ Public Class DB_Class_MySQL
                 For Each MyChar In MyChars
                     ' The code is a UTF-16 unit, so a character outside the basic plane becomes
                     ' two entities, one for each surrogate.
-                    MyCharCode = CInt(Convert.ToInt64(MyChar))
+                    MyCharCode = AscW(MyChar)
                     If MyCharCode > 127 Then
                         ' Example: "ä" (code 228) becomes "&#228;". Codes 0 to 127 pass through
                         ' unchanged.
@@ -472,7 +466,7 @@ Public Class DB_Class_MySQL
         Dim MyTableAccess As DB_Result_Class_MySQL
         ' Same LIKE matching as in FieldExists: % and _ in the table name are wildcards.
         Execute_SQL2("show tables like """ & MyTableName & """", MyTableAccess)
-        TableExists = CBool(MyTableAccess.HasRows)
+        TableExists = MyTableAccess.HasRows
         MyTableAccess.Close()
     End Function
 

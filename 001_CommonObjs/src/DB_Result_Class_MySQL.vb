@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports MySql.Data.MySqlClient
 
-Partial Public Class DB_Result_Class_MySQL
+Public Class DB_Result_Class_MySQL
   Inherits DB_Result_Class
 
   Public Overrides ReadOnly Property HasRows() As Boolean

@@ -1,5 +1,4 @@
 Option Explicit On
-Imports ADODB
 
 Public Class DB_Table_Class
     Private MyTableName As String

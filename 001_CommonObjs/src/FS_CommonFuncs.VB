@@ -109,7 +109,7 @@ EndError1:
 
     '//// Check if file already exists and renames it if necessary ////
     Function Check_Rename_File(ByVal MyFilePath As String, Optional ByVal MyNewFileName As String = "") As String
-        Dim myNewFilePath, myNewFilePath2, MyActualName As String
+        Dim myNewFilePath, MyActualName As String
         Dim myActualFolder As String = GetFolderPath(MyfilePath)
         MyActualName = GetFileName(MyNewFileName)
         InExcludePathTrail(myActualFolder, MyInExcludePathTrailModeEnum.DoIncludePathTrail)

@@ -91,7 +91,7 @@ Module Var_Conversions
 
     Function Seconds2Time(ByVal MySeconds As Integer) As String
         Dim myModuli, myHours As Integer
-        Dim myRet, myBuf As String
+        Dim myBuf As String
 
         ' For 3725 the remainder is 125, so the hours are 1. The minutes are then 2 and the
         ' seconds 5, giving "1:02:05".
@@ -113,8 +113,7 @@ Module Var_Conversions
         If Len(myBuf) > 0 Then myBuf += ":"
         myBuf += Mid("00", 1, 2 - Len(Format(myModuli, ""))) & myModuli
 
-        myRet = myBuf
-        Return myRet
+        Return myBuf
     End Function
 
 End Module

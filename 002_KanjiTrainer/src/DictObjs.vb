@@ -105,7 +105,6 @@ Public Class DictResourceContainer
     ''' The working list is a copy, so NextKanji removes entries without touching the merged list.
     ''' </summary>
     Public Sub StartRnd()
-        myTempLearnKanjis = New ArrayList
         myTempLearnKanjis = CType(myMergedKanijs.Clone, ArrayList)
     End Sub
     ''' <summary>

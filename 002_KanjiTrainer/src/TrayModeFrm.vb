@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On 
-Imports CommonObjs.Funcs
 Imports System.Threading
 
 Public Class TrayModeFrm
