@@ -585,7 +585,7 @@ Public MustInherit Class DB_Class
     Public MustOverride Function EndTransaction(ByVal DoCommit As Boolean) As Boolean
 
     Public MustOverride Function Execute_SQL(ByRef MyString As String, Optional ByVal DoCommit As Boolean = True, Optional ByVal MyParameters As ArrayList = Nothing) As Boolean
-    Public MustOverride Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = 0) As Boolean
+    Public MustOverride Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = CommandBehavior.Default) As Boolean
 
 
     Public Enum DB_OrderDirection

@@ -200,7 +200,7 @@ Public Class DB_Class_MySQL
         MyQueryActive = False
     End Function
 
-    Public Overrides Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = Nothing) As Boolean
+    Public Overrides Function Execute_SQL2(ByRef MyString As String, ByRef MyResult As DB_Result_Class, Optional ByVal MyCommandBehavior As System.Data.CommandBehavior = CommandBehavior.Default) As Boolean
         Dim MyMySQLCommand As MySqlCommand
         WaitForExecution()
         If Not ActiveConnectionIsConnected Then
@@ -489,7 +489,7 @@ Public Class DB_Class_MySQL
         MyCharset = GetCharset(MyCollation)
         ' MySQL needs at least one column in create table, so a placeholder DummyField int column
         ' is created first.
-        CreateTable = Execute_SQL("create table " & MyTableName & "(DummyField int) " & IIf(MyCharset.Length > 0, "DEFAULT CHARACTER SET " & MyCharset, "") & " " & IIf(MyCollation.Length > 0, "COLLATE " & MyCollation, "") & " " & IIf(MyEngine.Length > 0, "ENGINE = " & MyEngine, "") & " " & IIf(MyRowFormat.Length > 0, "ROW_FORMAT = " & MyRowFormat, ""))
+        CreateTable = Execute_SQL("create table " & MyTableName & "(" & MY_DUMMY_FIELD_NAME & " int) " & IIf(MyCharset.Length > 0, "DEFAULT CHARACTER SET " & MyCharset, "") & " " & IIf(MyCollation.Length > 0, "COLLATE " & MyCollation, "") & " " & IIf(MyEngine.Length > 0, "ENGINE = " & MyEngine, "") & " " & IIf(MyRowFormat.Length > 0, "ROW_FORMAT = " & MyRowFormat, ""))
     End Function
 
     'table related functions

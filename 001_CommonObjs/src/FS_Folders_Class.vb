@@ -199,10 +199,9 @@ Public Class FS_Folders_Class
 				.Date_Created = MyActFolder.DateCreated
 				.Date_Modified = MyActFolder.DateLastModified
 				.Date_Accessed = MyActFolder.DateLastAccessed
-				' File system attribute bits: 1 is read-only, 2 is hidden and 32 is archive.
-				.Is_Hidden = CBool(MyActFolder.attributes And 2)
-				.Is_Archived = CBool(MyActFolder.attributes And 32)
-				.Is_Readonly = CBool(MyActFolder.attributes And 1)
+				.Is_Hidden = CBool(MyActFolder.attributes And FileAttribute.Hidden)
+				.Is_Archived = CBool(MyActFolder.attributes And FileAttribute.Archive)
+				.Is_Readonly = CBool(MyActFolder.attributes And FileAttribute.ReadOnly)
 			End If
 			.FolderDepth = MyAct_Depth
 
@@ -240,9 +239,9 @@ Public Class FS_Folders_Class
 			MyXMLWriter.WriteAttributeString("DATE_MODIFIED", MyActFolder.DateLastModified)
 			MyXMLWriter.WriteAttributeString("DATE_ACCESSED", MyActFolder.DateLastAccessed)
 
-			MyXMLWriter.WriteAttributeString("IS_HIDDEN", Bool2Str(CBool(MyActFolder.attributes And 2), MyBoolStyleEnum.BoolYesNo))
-			MyXMLWriter.WriteAttributeString("IS_ARCHIVED", Bool2Str(CBool(MyActFolder.attributes And 32), MyBoolStyleEnum.BoolYesNo))
-			MyXMLWriter.WriteAttributeString("IS_READONLY", Bool2Str(CBool(MyActFolder.attributes And 1), MyBoolStyleEnum.BoolYesNo))
+			MyXMLWriter.WriteAttributeString("IS_HIDDEN", Bool2Str(CBool(MyActFolder.attributes And FileAttribute.Hidden), MyBoolStyleEnum.BoolYesNo))
+			MyXMLWriter.WriteAttributeString("IS_ARCHIVED", Bool2Str(CBool(MyActFolder.attributes And FileAttribute.Archive), MyBoolStyleEnum.BoolYesNo))
+			MyXMLWriter.WriteAttributeString("IS_READONLY", Bool2Str(CBool(MyActFolder.attributes And FileAttribute.ReadOnly), MyBoolStyleEnum.BoolYesNo))
 		End If
 
 		MyXMLWriter.WriteAttributeString("FOLDER_DEPTH", CStr(MyAct_Depth))
@@ -266,9 +265,9 @@ Public Class FS_Folders_Class
 				MyXMLWriter.WriteAttributeString("DATE_MODIFIED", MyActFileObj.DateLastModified)
 				MyXMLWriter.WriteAttributeString("DATE_ACCESSED", MyActFileObj.DateLastAccessed)
 
-				MyXMLWriter.WriteAttributeString("IS_HIDDEN", Bool2Str(CBool(MyActFileObj.attributes And 2), MyBoolStyleEnum.BoolYesNo))
-				MyXMLWriter.WriteAttributeString("IS_ARCHIVED", Bool2Str(CBool(MyActFileObj.attributes And 32), MyBoolStyleEnum.BoolYesNo))
-				MyXMLWriter.WriteAttributeString("IS_READONLY", Bool2Str(CBool(MyActFileObj.attributes And 1), MyBoolStyleEnum.BoolYesNo))
+				MyXMLWriter.WriteAttributeString("IS_HIDDEN", Bool2Str(CBool(MyActFileObj.attributes And FileAttribute.Hidden), MyBoolStyleEnum.BoolYesNo))
+				MyXMLWriter.WriteAttributeString("IS_ARCHIVED", Bool2Str(CBool(MyActFileObj.attributes And FileAttribute.Archive), MyBoolStyleEnum.BoolYesNo))
+				MyXMLWriter.WriteAttributeString("IS_READONLY", Bool2Str(CBool(MyActFileObj.attributes And FileAttribute.ReadOnly), MyBoolStyleEnum.BoolYesNo))
 
 				MyXMLWriter.WriteEndElement()
 
