@@ -21,7 +21,7 @@ Public Class Config_Class
         End If
     End Function
 
-    Public Function KeyExists(ByVal MyKey As String) As String
+    Public Function KeyExists(ByVal MyKey As String) As Boolean
         Return MyConfigValues.ContainsKey(MyKey)
     End Function
 
