@@ -449,11 +449,11 @@ Public Class DB_Class_MySQL
     End Function
 
     Public Overrides Function FieldExists(ByVal MyTableName As String, ByVal MyFieldName As String) As Boolean
-        Dim MyID As DB_Result_Class_MySQL
+        Dim MyResult As DB_Result_Class_MySQL
         ' LIKE treats % and _ in the name as wildcards, so such names can match other fields.
-        Execute_SQL2("show fields from " & MyTableName & " like " & Chr(34) & MyFieldName & Chr(34), MyID)
-        FieldExists = MyID.HasRows
-        MyID.Close()
+        Execute_SQL2("show fields from " & MyTableName & " like " & Chr(34) & MyFieldName & Chr(34), MyResult)
+        FieldExists = MyResult.HasRows
+        MyResult.Close()
     End Function
 
     Public Overrides Function DeleteField(ByVal MyTableName As String, ByVal MyFieldName As String) As Boolean

@@ -28,22 +28,22 @@ Public Class Settings_Class
     End Function
 
     Public Function SaveAllSettings() As Boolean
-        Dim MyItemArray As DB_Item_Class
+        Dim MyValueItem As DB_Item_Class
         Dim MyUpdateString As String
         'Save All Settings
         With MyConn
             'set item
-            MyItemArray = New DB_Item_Class(0, "MyValue", "", "", False, MySettingsTable.TableName, Nothing, False)
+            MyValueItem = New DB_Item_Class(0, "MyValue", "", "", False, MySettingsTable.TableName, Nothing, False)
             For Each MySettingsItem In MySettings.Values
                 Select Case LCase(MySettingsItem.MyKey)
                     ' The valid_chars key, in any letter case, is never written back.
                     Case "valid_chars" 'Do Nothing
                     Case Else
-                        MyItemArray.MyValue = MySettingsItem.MyValue
+                        MyValueItem.MyValue = MySettingsItem.MyValue
                         ' The key becomes a double-quoted literal with backslashes and quotes
                         ' doubled, e.g. a"b\c gives "a""b\\c".
                         MyUpdateString = " MyKey = """ & Replace(Replace(MySettingsItem.MyKey, "\", "\\"), """", """""") & """"
-                        .Set_Single_String_Value(MyItemArray, MyUpdateString)
+                        .Set_Single_String_Value(MyValueItem, MyUpdateString)
                 End Select
             Next
         End With

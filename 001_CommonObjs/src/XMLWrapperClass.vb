@@ -119,17 +119,17 @@ Public Class XMLWrapperClass
 
     'Add a new Attribute object, can add up to 1 additional attribute, it's to compact the add attributes lines
     Shared Function AddAttribute(ByVal MyNode As XmlNode, ByVal MyAttribName As String, ByVal MyAttribValue As String, Optional ByVal MyAttribName2 As String = "", Optional ByVal MyAttribValue2 As String = "") As XmlAttribute
-        Dim myct As XmlAttribute
-        myct = MyNode.OwnerDocument.CreateAttribute(MyAttribName)
-        myct.Value = MyAttribValue
+        Dim myAttrib As XmlAttribute
+        myAttrib = MyNode.OwnerDocument.CreateAttribute(MyAttribName)
+        myAttrib.Value = MyAttribValue
         ' An attribute with the same name replaces the existing one.
-        MyNode.Attributes.Append(myct)
+        MyNode.Attributes.Append(myAttrib)
         If Len(MyAttribName2) > 0 Then
-            myct = MyNode.OwnerDocument.CreateAttribute(MyAttribName2)
-            myct.Value = MyAttribValue2
-            MyNode.Attributes.Append(myct)
+            myAttrib = MyNode.OwnerDocument.CreateAttribute(MyAttribName2)
+            myAttrib.Value = MyAttribValue2
+            MyNode.Attributes.Append(myAttrib)
         End If
         ' Returns the second attribute when one was added, otherwise the first.
-        Return myct
+        Return myAttrib
     End Function
 End Class

@@ -59,12 +59,12 @@ Public Class AnalyseFrm
         ' Items.Add runs before Tag is set, and ListSorter reads Tag. The sorter must stay
         ' detached until every row has its Tag.
         Me.ListView1.ListViewItemSorter = Nothing
-        For Each UK As Kanji In thisDicts.MergedKanjis
-            Dim myItem As ListViewItem = Me.ListView1.Items.Add(UK.FullName)
-            myItem.Tag = UK
-            myItem.SubItems.Add(UK.Reading)
-            myItem.SubItems.Add(UK.KnownValue)
-            myItem.SubItems.Add(UK.Translation)
+        For Each aKanji As Kanji In thisDicts.MergedKanjis
+            Dim myItem As ListViewItem = Me.ListView1.Items.Add(aKanji.FullName)
+            myItem.Tag = aKanji
+            myItem.SubItems.Add(aKanji.Reading)
+            myItem.SubItems.Add(aKanji.KnownValue)
+            myItem.SubItems.Add(aKanji.Translation)
         Next
         Me.ListView1.ListViewItemSorter = New ListSorter(Me.ListView1)
         Me.ListView1.Sort()
@@ -86,17 +86,17 @@ Public Class AnalyseFrm
         ' An empty search text matches every word of the chosen type.
         Dim strSearch As String = Me.TextBox1.Text.ToLower
         Dim SearchRet As New DictResourceContainer
-        For Each UK As Kanji In Me.myDicts.MergedKanjis
+        For Each aKanji As Kanji In Me.myDicts.MergedKanjis
             'Store all Result kanji in SearchRet
-            If Me.ComboBox1.Text = "All" OrElse Me.ComboBox1.Text = Kanji.KanjiType2Str(UK.Type) Then
-                If strSearch = "" OrElse InStr(LCase(UK.FullName), strSearch) <> 0 OrElse InStr(LCase(UK.Reading), strSearch) <> 0 Then
-                    SearchRet.MergedKanjis.Add(UK)
+            If Me.ComboBox1.Text = "All" OrElse Me.ComboBox1.Text = Kanji.KanjiType2Str(aKanji.Type) Then
+                If strSearch = "" OrElse InStr(LCase(aKanji.FullName), strSearch) <> 0 OrElse InStr(LCase(aKanji.Reading), strSearch) <> 0 Then
+                    SearchRet.MergedKanjis.Add(aKanji)
                 Else 'Search translations
                     ' Translations are searched only when the name and reading did not match. Exit
                     ' For adds each word at most once.
-                    For Each strTrans As String In UK.Translations.Values
+                    For Each strTrans As String In aKanji.Translations.Values
                         If InStr(LCase(strTrans), strSearch) <> 0 Then
-                            SearchRet.MergedKanjis.Add(UK)
+                            SearchRet.MergedKanjis.Add(aKanji)
                             Exit For
                         End If
                     Next
@@ -112,11 +112,11 @@ Public Class AnalyseFrm
         If MsgBox("Reset all ratings ?", MsgBoxStyle.OKCancel, "Reset ratings") = MsgBoxResult.Cancel Then
             Exit Sub
         End If
-        For Each UK As Kanji In Me.myDicts.MergedKanjis
-            UK.KnownValue = 0
+        For Each aKanji As Kanji In Me.myDicts.MergedKanjis
+            aKanji.KnownValue = 0
             ' Dictionaries are keyed by name, so each name is saved once.
-            If Not DictHash.ContainsKey(UK.Dict.Name) Then
-                DictHash.Add(UK.Dict.Name, UK.Dict)
+            If Not DictHash.ContainsKey(aKanji.Dict.Name) Then
+                DictHash.Add(aKanji.Dict.Name, aKanji.Dict)
             End If
         Next
         For Each strKey As String In DictHash.Keys

@@ -5,7 +5,7 @@ Imports System.Xml
 
 Public Class DictResourceContainer
     Private myLoadedDictRes As New Hashtable
-    Private myMergedKanijs As New ArrayList
+    Private myMergedKanjis As New ArrayList
     Private myTempLearnKanjis As ArrayList
     Private myRPU As IProgressUpdater
 
@@ -21,7 +21,7 @@ Public Class DictResourceContainer
     End Property
     Public ReadOnly Property TotalKanjiCount() As Integer
         Get
-            Return myMergedKanijs.Count
+            Return myMergedKanjis.Count
         End Get
     End Property
     ''' <summary>
@@ -43,7 +43,7 @@ Public Class DictResourceContainer
             Dim aReturn As New ArrayList
             Dim aIndex As Integer
 
-            aCloned = CType(myMergedKanijs.Clone, ArrayList)
+            aCloned = CType(myMergedKanjis.Clone, ArrayList)
             While aCloned.Count > 0
                 aIndex = myRnd.Next(0, aCloned.Count)
                 aReturn.Add(aCloned.Item(aIndex))
@@ -54,7 +54,7 @@ Public Class DictResourceContainer
     End Property
     Public ReadOnly Property MergedKanjis() As ArrayList
         Get
-            Return myMergedKanijs
+            Return myMergedKanjis
         End Get
     End Property
 
@@ -85,7 +85,7 @@ Public Class DictResourceContainer
 
         Dim aCnt As Integer
 
-        myMergedKanijs.Clear()
+        myMergedKanjis.Clear()
 
         For Each ThisDict As DictResource In myLoadedDictRes.Values
             ' The counter restarts for each dictionary because progress is reported against that
@@ -93,7 +93,7 @@ Public Class DictResourceContainer
             aCnt = 1
             For Each ThisKanji As Kanji In ThisDict.Kanjis
                 If myRPU Is Nothing = False Then myRPU.UpdateProgress("Adding Kanjis", aCnt, ThisDict.Kanjis.Count)
-                myMergedKanijs.Add(ThisKanji)
+                myMergedKanjis.Add(ThisKanji)
                 aCnt += 1
             Next
         Next
@@ -105,7 +105,7 @@ Public Class DictResourceContainer
     ''' The working list is a copy, so NextKanji removes entries without touching the merged list.
     ''' </summary>
     Public Sub StartRnd()
-        myTempLearnKanjis = CType(myMergedKanijs.Clone, ArrayList)
+        myTempLearnKanjis = CType(myMergedKanjis.Clone, ArrayList)
     End Sub
     ''' <summary>
     ''' Picks and removes one entry from the working list, then appends thisAddKanji, so the entry
@@ -174,9 +174,9 @@ Public Class DictResourceContainer
     Public Sub CreateRelations()
         Dim aCnt As Integer
         aCnt = 1
-        For Each ThisKanji As Kanji In myMergedKanijs
+        For Each ThisKanji As Kanji In myMergedKanjis
             If myRPU Is Nothing = False Then
-                myRPU.UpdateProgress("Creating relations", aCnt, myMergedKanijs.Count)
+                myRPU.UpdateProgress("Creating relations", aCnt, myMergedKanjis.Count)
             End If
             CreateRelationsSingle(ThisKanji)
             aCnt += 1
@@ -193,7 +193,7 @@ Public Class DictResourceContainer
 
         For Each aChar In thisKanji.FullName.ToCharArray
             If Kanji.IsHiragana(aChar) = False And Not aChar = "-" Then
-                For Each aRelKanji In myMergedKanijs
+                For Each aRelKanji In myMergedKanjis
                     If Not aRelKanji Is thisKanji Then
                         If InStr(aRelKanji.FullName, CStr(aChar)) > 0 Then
                             thisKanji.AddRelation(aRelKanji)
