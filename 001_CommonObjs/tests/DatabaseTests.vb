@@ -32,7 +32,7 @@ Public Class DatabaseTests
         Return aTable
     End Function
 
-    ' C4: by parameters, by a DB config file, and a refused login.
+    ' Connects by parameters and by a DB config file; a login is refused.
     <Fact>
     Public Sub ConnectsByParametersAndConfigFile()
         Dim aDB As DB_Class_MySQL = Connect()
@@ -52,7 +52,7 @@ Public Class DatabaseTests
         aDB.Disconnect_DB()
     End Sub
 
-    ' C4: databases, tables, fields and keys made and read back.
+    ' Databases, tables, fields and keys made and read back.
     <Fact>
     Public Sub CreatesAndReadsStructure()
         Dim aDB As DB_Class_MySQL = Connect()
@@ -94,7 +94,7 @@ Public Class DatabaseTests
         aDB.Disconnect_DB()
     End Sub
 
-    ' C4: a row inserted through the table's items, read, changed, counted and deleted.
+    ' A row inserted through the table's items, read, changed, counted and deleted.
     <Fact>
     Public Sub InsertsSelectsUpdatesAndDeletesRows()
         Dim aDB As DB_Class_MySQL = Connect()
@@ -162,7 +162,7 @@ Public Class DatabaseTests
         aDB.Disconnect_DB()
     End Sub
 
-    ' C4: cursors, a rolled back transaction and a bad statement.
+    ' Cursors, a rolled back transaction and a bad statement.
     <Fact>
     Public Sub CursorsTransactionsAndErrors()
         Dim aDB As DB_Class_MySQL = Connect()
@@ -214,7 +214,6 @@ Public Class DatabaseTests
         aDB.Disconnect_DB()
     End Sub
 
-    ' C5
     <Fact>
     Public Sub SettingsAreAddedSavedAndReadBack()
         Dim aDB As DB_Class_MySQL = Connect()

@@ -21,7 +21,7 @@ Public Class FolderTests
         Return aList.ToArray
     End Function
 
-    ' C6: list mode, with the depth and folder limits.
+    ' List mode, with the depth and folder limits.
     <Fact>
     Public Sub ListModeWalksAndLimits()
         Dim aRoot As String = MakeTree()
@@ -40,7 +40,7 @@ Public Class FolderTests
         Assert.False(aWalker.Read_Subfolders(Path.Combine(aRoot, "missing")))
     End Sub
 
-    ' C6: XML mode writes FOLDER and FILE elements and counts the files.
+    ' XML mode writes FOLDER and FILE elements and counts the files.
     <Fact>
     Public Sub XmlModeWritesFoldersAndFiles()
         Dim aRoot As String = MakeTree()

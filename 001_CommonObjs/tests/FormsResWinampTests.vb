@@ -1,6 +1,5 @@
 Public Class FormsResWinampTests
 
-    ' C7
     <Fact>
     Public Sub WorkingMsgShowsProgress()
         Dim aMsg As New WorkingMsg("Working", 10)
@@ -28,14 +27,13 @@ Public Class FormsResWinampTests
         End Sub
     End Class
 
-    ' C8
     <Fact>
     Public Sub ResManagerReplacesProductPlaceholders()
         ' The product is the one the library sees: the entry program's, or its own under the test host.
         Assert.Matches("^[^\[\]]+ version [0-9][^\[\]]*$", New TestResManager().GetStr("ABOUT"))
     End Sub
 
-    ' C9: Do_TrackList writes the list and hands it to the player, which the stand-in records.
+    ' Do_TrackList writes the list and hands it to the player, which the stand-in records.
     <Fact>
     Public Sub WinampGetsTrackListsOnItsCommandLine()
         Dim aDir As String = Path.Combine(Path.GetTempPath(), "wa_" & Guid.NewGuid.ToString("N"))

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class RegistryTests
 
-    ' C3: settings under the program key; a missing one writes its default back.
+    ' Settings under the program key; a missing one writes its default back.
     <Fact>
     Public Sub SettingsSavedReadAndDeleted()
         Dim aProgramKey As String = "Software\CommonObjsTests_" & Guid.NewGuid.ToString("N")
@@ -21,7 +21,7 @@ Public Class RegistryTests
         Registry.LocalMachine.DeleteSubKey(aProgramKey)
     End Sub
 
-    ' C3: cached values are served from the cache until UpdateRegKeys rereads them.
+    ' Cached values are served from the cache until UpdateRegKeys rereads them.
     <Fact>
     Public Sub CacheServesValuesUntilUpdated()
         Dim aProgramKey As String = "Software\CommonObjsTests_" & Guid.NewGuid.ToString("N")
@@ -50,7 +50,7 @@ Public Class RegistryTests
         Registry.LocalMachine.DeleteSubKeyTree(aProgramKey)
     End Sub
 
-    ' C3: the program's start builds MyReg, and keys listed in MyRegKeys are read and written.
+    ' The program's start builds MyReg, and keys listed in MyRegKeys are read and written.
     <Fact>
     Public Sub MainClassStartsRegistryAccess()
         MainClass.main()

@@ -10,7 +10,6 @@ Public Class XmlConfigTests
         Return Path.Combine(aDir, thisName)
     End Function
 
-    ' C1
     <Fact>
     Public Sub XmlDocumentBuiltSavedAndReadBack()
         Dim aFile As String = TempFile("doc.xml")
@@ -51,7 +50,6 @@ Public Class XmlConfigTests
         Assert.Equal(aSaved, File.ReadAllText(aFile))
     End Sub
 
-    ' C2
     <Fact>
     Public Sub ConfigKeepsRegisteredKeysAcrossReload()
         Dim aFile As String = TempFile("config.xml")

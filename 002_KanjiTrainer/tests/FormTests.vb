@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class FormTests
 
-    ' K5: a dictionary made in the editor loads in the main form and opens again in the editor.
+    ' A dictionary made in the editor loads in the main form and opens again in the editor.
     <Fact>
     Public Sub EditorSavesADictionaryThatLoads()
         Dim aDir As String = NewTempDir()
@@ -75,7 +75,6 @@ Public Class FormTests
         Return thisFrm.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(thisIndex).Text).ToArray
     End Function
 
-    ' K11
     <Fact>
     Public Sub AnalyseListsSortsAndResetsRatings()
         Dim aDir As String = NewTempDir()
@@ -101,7 +100,7 @@ Public Class FormTests
         aMain.Dispose()
     End Sub
 
-    ' K12: name, reading and translation are searched; the type filter narrows the result.
+    ' Name, reading and translation are searched; the type filter narrows the result.
     <Fact>
     Public Sub SearchByTextAndType()
         Dim aDir As String = NewTempDir()
@@ -125,7 +124,6 @@ Public Class FormTests
         aMain.Dispose()
     End Sub
 
-    ' K13
     <Fact>
     Public Sub TypeGameSolvesWordsInBothModes()
         Dim aDir As String = NewTempDir()
@@ -179,7 +177,7 @@ Public Class FormTests
         aMain.Dispose()
     End Sub
 
-    ' K14: the word, then its spaced reading and translation; pause holds it; the tray menu sets
+    ' The word, then its spaced reading and translation; pause holds it; the tray menu sets
     ' the interval and restores the main form.
     <Fact>
     Public Sub TrayModeCyclesWords()

@@ -2,7 +2,6 @@ Imports System.IO
 
 Public Class MainFrmTests
 
-    ' K1
     <Fact>
     Public Sub StartShowsEmptyMainWindow()
         Dim aFrm As MainFrm = StartMainFrm(NewTempDir())
@@ -11,7 +10,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K2
     <Fact>
     Public Sub LoadTwoFilesMergesThemAndBuildsRelations()
         Dim aDir As String = NewTempDir()
@@ -28,7 +26,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K3
     <Fact>
     Public Sub RecentSetIsSavedOfferedAndReloaded()
         Dim aDir As String = NewTempDir()
@@ -47,7 +44,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K3: a label longer than 30 characters ends in "..." and keeps every path; a sixth set drops
+    ' A label longer than 30 characters ends in "..." and keeps every path; a sixth set drops
     ' the alphabetically first label, and the next start offers five.
     <Fact>
     Public Sub RecentSetsKeepFiveLabels()
@@ -74,7 +71,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K2: a file that is not XML is skipped, and a dictionary whose name is loaded already is left
+    ' A file that is not XML is skipped, and a dictionary whose name is loaded already is left
     ' out, while the other files of the call load.
     <Fact>
     Public Sub LoadingSkipsBadFilesAndLoadedNames()
@@ -88,7 +85,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K4
     <Fact>
     Public Sub UnloadAllEmptiesTheSet()
         Dim aDir As String = NewTempDir()
@@ -101,7 +97,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K6: a right answer raises the rating and writes it to the file; wrong ones lower it and show
+    ' A right answer raises the rating and writes it to the file; wrong ones lower it and show
     ' one more hint each time.
     <Fact>
     Public Sub ReadingModeRatesAndHints()
@@ -149,7 +145,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K6: however many answers are given, the rating and the file's knownval stay within -3..3.
+    ' However many answers are given, the rating and the file's knownval stay within -3..3.
     <Fact>
     Public Sub RatingsStayWithinRange()
         Dim aDir As String = NewTempDir()
@@ -178,7 +174,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K7
     <Fact>
     Public Sub WritingModeShowsReadingsAndMovesOn()
         Dim aDir As String = NewTempDir()
@@ -202,7 +197,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K8: unknown first picks the lowest KnownValue, known first the highest.
+    ' Unknown first picks the lowest KnownValue, known first the highest.
     <Fact>
     Public Sub MixModesPickByKnownValue()
         Dim aDir As String = NewTempDir()
@@ -220,7 +215,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K9
     <Fact>
     Public Sub RelationsListedWithOptionalReading()
         Dim aDir As String = NewTempDir()
@@ -237,7 +231,7 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K10: the code is lowercased; an unknown one is warned about and still used.
+    ' The code is lowercased; an unknown one is warned about and still used.
     <Fact>
     Public Sub TranslationLanguageCode()
         Dim aDir As String = NewTempDir()
@@ -256,7 +250,6 @@ Public Class MainFrmTests
         aFrm.Dispose()
     End Sub
 
-    ' K15
     <Fact>
     Public Sub SettingsAreSavedAndReadOnNextStart()
         Dim aDir As String = NewTempDir()
