@@ -102,7 +102,7 @@ Public Class TrayModeFrm
         Dim myChar As Char
         ' "かな" becomes "か な", with the trailing space trimmed.
         For Each myChar In thisStr.ToCharArray
-            RetStr = RetStr & CType(myChar, String) & " "
+            RetStr = RetStr & myChar & " "
         Next
         Return RetStr.TrimEnd()
     End Function
