@@ -485,11 +485,11 @@ Public MustInherit Class DB_Class
     End Function
 
     ''' <summary>
-    ''' The item's value as a parameter of the statement; only NOW() for a date or time stays in
-    ''' the SQL text.
+    ''' The item's value as a parameter of the statement; only NOW(), and TRUE, FALSE or NULL for an
+    ''' unquoted type, stay in the SQL text.
     ''' </summary>
     Private Function Needs_Char34(ByVal MyItem As DB_Item_Class, ByVal MyParameters As ArrayList) As String
-        If Needs_Char34(MyItem.MyType, MyItem.MyValue) Or UCase(MyItem.MyValue) <> "NOW()" Then
+        If Needs_Char34(MyItem.MyType, MyItem.MyValue) Or Array.IndexOf(New String() {"NOW()", "TRUE", "FALSE", "NULL"}, UCase(MyItem.MyValue)) < 0 Then
             Needs_Char34 = Add_Parameter(MyParameters, MyItem.MyValue)
         Else
             Needs_Char34 = MyItem.MyValue

@@ -100,12 +100,16 @@ Public Class DatabaseTests
         Dim aDB As DB_Class_MySQL = Connect()
         Dim aTable As String = NewItemsTable(aDB)
         Assert.True(aDB.CreateField(aTable, "note", "text", "", True, ""))
+        Assert.True(aDB.CreateField(aTable, "flag", "tinyint(1)", "0", False, ""))
+        Assert.True(aDB.CreateField(aTable, "n", "int(11)", "", True, ""))
         Dim aItems As New DB_Table_Class(aTable, aDB)
-        Assert.Equal(4, aItems.AnzDBitems)
+        Assert.Equal(6, aItems.AnzDBitems)
         Assert.Equal("none", CType(aItems.MyDBItems(aItems.Get_Index("NAME")), DB_Item_Class).EmptyValue)
         aItems.MyDBItems(aItems.Get_Index("name")).MyValue = "漢字 ä ""q"""
         aItems.MyDBItems(aItems.Get_Index("num")).MyValue = "5"
-        Assert.Equal(1, aDB.Insert_Single_Row(aItems.MyDBItems))
+        aItems.MyDBItems(aItems.Get_Index("flag")).MyValue = True
+        aItems.MyDBItems(aItems.Get_Index("n")).MyValue = "NULL"
+        Assert.Empty(AnswerBoxes(Sub() Assert.Equal(1, aDB.Insert_Single_Row(aItems.MyDBItems))))
         aItems.MyDBItems(aItems.Get_Index("name")).MyValue = "second"
         aItems.MyDBItems(aItems.Get_Index("note")).MyValue = "two words"
         Assert.Equal(2, aDB.Insert_Single_Row(aItems.MyDBItems))
@@ -114,6 +118,8 @@ Public Class DatabaseTests
         Dim aId As Integer = -1
         Assert.Single(AnswerBoxes(Sub() aId = aDB.Insert_Single_Row(aItems.MyDBItems)))
         Assert.Equal(0, aId)
+        ' A Boolean and NULL for numeric columns are stored as 1 and NULL.
+        Assert.Equal(2, aDB.GetCount(aTable, "flag = 1 and n is null"))
 
         ' Non-ASCII text is stored as &#NNN; and read back as it was.
         Dim aRaw As DB_Result_Class = aDB.Select_Data("name", aTable, "id = 1")
@@ -136,8 +142,11 @@ Public Class DatabaseTests
         aDB.Select_Data(aItems.MyDBItems, "id = 2", True)
         Assert.Equal("second", aItems.MyDBItems(aItems.Get_Index("name")).MyValue)
         aItems.MyDBItems(aItems.Get_Index("num")).MyValue = "9"
-        Assert.True(aDB.Update_Single_Row(aItems.MyDBItems, "id = 2"))
+        aItems.MyDBItems(aItems.Get_Index("flag")).MyValue = False
+        aItems.MyDBItems(aItems.Get_Index("n")).MyValue = "NULL"
+        Assert.Empty(AnswerBoxes(Sub() Assert.True(aDB.Update_Single_Row(aItems.MyDBItems, "id = 2"))))
         Assert.Equal(9, aDB.Get_Single_Num_Value(aItems.MyDBItems(aItems.Get_Index("num")), "id = 2"))
+        Assert.Equal(1, aDB.GetCount(aTable, "flag = 0 and n is null"))
         ' An item without a name is skipped when the row is loaded.
         Dim aSelect As New SortedList From {{0, aItems.MyDBItems(aItems.Get_Index("name"))}, {1, New DB_Item_Class(0, "", "", "", False, aTable, Nothing, False)}, {2, aItems.MyDBItems(aItems.Get_Index("num"))}}
         aItems.EmptyAllValues()
