@@ -98,11 +98,13 @@ Public Class CreateDictFrm
         ListKanjis()
     End Sub
 
-    ' Change: the word keeps its place and its XML node.
+    ' Change: the word keeps its place, its XML node and its rating (a word added here has neither).
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         If Me.ListView1.SelectedIndices.Count = 0 Then Exit Sub
         Dim aIndex As Integer = Me.ListView1.SelectedIndices(0)
-        myDict.Kanjis(aIndex) = KanjiFromInput(CType(myDict.Kanjis(aIndex), Kanji).XMLKanjiNode)
+        Dim aOld As Kanji = CType(myDict.Kanjis(aIndex), Kanji)
+        myDict.Kanjis(aIndex) = KanjiFromInput(aOld.XMLKanjiNode)
+        If aOld.KnownValue <> 0 Then CType(myDict.Kanjis(aIndex), Kanji).KnownValue = aOld.KnownValue
         ListKanjis()
     End Sub
 

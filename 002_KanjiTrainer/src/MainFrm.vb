@@ -546,6 +546,7 @@ Partial Public Class MainFrm
             If Not myTrayModeFrm Is Nothing Then
                 myTrayModeFrm.Dispose()
             End If
+            myIcon.Visible = False
             Me.Close()
 
         ElseIf aText = "Restore" Then

@@ -53,7 +53,13 @@ Public Class FormTests
         ' A dictionary opened and saved again keeps its ratings.
         Dim aNature As String = WriteFile(aDir, "a.xml", NatureDict)
         aFrm.OpenDict(aNature)
+        aFrm.Show()
+        ' A rated word changed keeps its rating.
+        aFrm.ListView1.Items(0).Selected = True
+        aFrm.TextBox5.Text &= "fr: montagne"
+        aFrm.Button5.PerformClick()
         aFrm.SaveDictFile(aNature)
+        Assert.Contains("montagne", File.ReadAllText(aNature))
         Assert.Contains("knownval=""2""", File.ReadAllText(aNature))
         Assert.Contains("knownval=""-1""", File.ReadAllText(aNature))
         aFrm.Dispose()
